@@ -25,6 +25,15 @@ Public Class Form5
 
     End Sub
 
+    ''' <summary>
+    ''' OK and Enter hand the value back in sinNeuesSoll, unrounded; Value keeps it within the limits.
+    ''' </summary>
+    Private Sub Wertnehmen()
+        sinNeuesSoll = CSng(NumericUpDown1.Value)
+        bolFlag = True
+        Me.DialogResult = DialogResult.OK
+    End Sub
+
     Private Sub Form5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim intPos, intPos1 As Integer
 
