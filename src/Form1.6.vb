@@ -38,7 +38,7 @@ Partial Public Class Form1
             ' A cancelled dialog clears the name, so no file is opened and FileOK stays False.
             If FileDialog3.ShowDialog() <> DialogResult.OK Then FileDialog3.FileName = ""
             If FileDialog3.FileName <> "" Then
-                Dim FileName As String = FileDialog3.FileName.ToUpper
+                Dim FileName As String = FileDialog3.FileName
                 Try
                     ' File number 1 is also used by MenuItem13_Click, so it must be closed before
                     ' either routine opens it again.

@@ -142,7 +142,7 @@ Partial Public Class Form1
             sfd.ShowDialog()
             If sfd.FileName <> "" Then
                 Dim File As String
-                File = sfd.FileName.ToUpper
+                File = sfd.FileName
                 Try
                     FileOpen(2, File, OpenMode.Output)    '2 zum Datei anlegen
                     B = True

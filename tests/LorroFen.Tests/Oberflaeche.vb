@@ -82,6 +82,42 @@ Public Module Oberflaeche
         Return Sub(F) CType(F.Controls.Find(Name, True)(0), Button).PerformClick()
     End Function
 
+    ''' <summary>Answers a file dialog with a file name, as typed into it.</summary>
+    Public Function Datei(ByVal Name As String) As Action(Of Form)
+        Return Sub(F)
+                   Dim Feld As ComboBox = F.Controls.OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown)
+                   Feld.Text = Name
+                   F.Controls.OfType(Of Button)().First(Function(B) B.Text = "Open" Or B.Text = "Save").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Enters a value into a control of the dialog, then clicks a button (OK by default).</summary>
+    Public Function Eingabe(ByVal Name As String, ByVal Wert As Object, Optional ByVal Knopf As String = "Button2") As Action(Of Form)
+        Return Sub(F)
+                   Dim Feld As Control = F.Controls.Find(Name, True)(0)
+                   If TypeOf Feld Is ListControl Then
+                       CType(Feld, Object).SelectedItem = Wert
+                   ElseIf TypeOf Feld Is NumericUpDown Then
+                       CType(Feld, NumericUpDown).Text = CStr(Wert)
+                   Else
+                       Feld.Text = CStr(Wert)
+                   End If
+                   Klick(Knopf)(F)
+               End Sub
+    End Function
+
+    ''' <summary>Two presses of the left mouse button, as the lists count a double click.</summary>
+    Public Sub Doppelklick(ByVal Liste As Control)
+        Dim Druck = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For i As Integer = 1 To 2
+            Druck.Invoke(Liste, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Next
+    End Sub
+
+    Public Function Zeilen(ByVal Liste As ListBox) As String()
+        Return Liste.Items.Cast(Of Object)().Select(Function(Z) CStr(Z)).ToArray()
+    End Function
+
     Public Function Element(Of T As Control)(ByVal F As Form, ByVal Name As String) As T
         Return CType(F.Controls.Find(Name, True)(0), T)
     End Function
