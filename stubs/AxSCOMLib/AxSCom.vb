@@ -19,7 +19,7 @@ End Namespace
 Namespace AxSCOMLib
     ''' <summary>
     ''' Port n is the device that SCOM_COM&lt;n&gt; names, else /dev/ttyS&lt;n-1&gt;. Received bytes
-    ''' are read on a thread of their own and OnComm is posted to the thread that opened the port.
+    ''' are read on a thread of their own and OnComm is posted to the thread of the control's window.
     ''' </summary>
     Public Class AxSCom
         Inherits Control
@@ -32,7 +32,6 @@ Namespace AxSCOMLib
         Private tcp As TcpClient
         Private stream As Stream
         Private reader As Thread
-        Private context As SynchronizationContext
         Private posted As Boolean
         Private openFlag As Boolean
 
@@ -106,7 +105,7 @@ Namespace AxSCOMLib
                 serial.Open()
                 stream = serial.BaseStream
             End If
-            context = If(SynchronizationContext.Current, New SynchronizationContext())
+            If Not IsHandleCreated Then CreateHandle()
             openFlag = True
             reader = New Thread(AddressOf ReadLoop) With {.IsBackground = True}
             reader.Start(stream)
@@ -149,14 +148,18 @@ Namespace AxSCOMLib
 
         Private Sub PostOnComm()
             SyncLock received
-                If posted OrElse context Is Nothing Then Return
+                If posted Then Return
                 posted = True
             End SyncLock
-            context.Post(AddressOf RaiseReceive, Nothing)
+            Try
+                BeginInvoke(New Action(AddressOf RaiseReceive))
+            Catch ex As InvalidOperationException
+                ' The window is gone.
+            End Try
         End Sub
 
         ''' <summary>Runs on the UI thread; raises again after the handler while bytes remain.</summary>
-        Private Sub RaiseReceive(ByVal state As Object)
+        Private Sub RaiseReceive()
             SyncLock received
                 posted = False
             End SyncLock
