@@ -6,12 +6,14 @@
 ''' </summary>
 Public Module Oberflaeche
     Public Meldungen As New List(Of String)
+    Public Dialoge As New List(Of String)
 
     Public Sub Ausfuehren(ByVal Ablauf As Action, ByVal ParamArray Antworten() As Action(Of Form))
         Dim Fehler As Exception = Nothing
         Dim Offen As New Queue(Of Action(Of Form))(Antworten)
         Dim Gesehen As New List(Of Form)
         Meldungen.Clear()
+        Dialoge.Clear()
         Dim Faden As New Threading.Thread(
             Sub()
                 Dim Uhr As New Timer With {.Interval = 150}
@@ -20,6 +22,7 @@ Public Module Oberflaeche
                         For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                             If F.Modal AndAlso F.Visible AndAlso Not Gesehen.Contains(F) AndAlso Not TypeOf F Is LorroFen.Form9 Then
                                 Gesehen.Add(F)
+                                Dialoge.Add(F.GetType().Name)
                                 Dim Text As String = Meldung(F)
                                 If Text IsNot Nothing Then Meldungen.Add(Text)
                                 If Offen.Count = 0 Then
@@ -62,6 +65,15 @@ Public Module Oberflaeche
         If Feld Is Nothing Then Return Nothing
         Return CStr(Feld.GetValue(F))
     End Function
+
+    ''' <summary>Lets the messages run until the condition holds, at most the given seconds.</summary>
+    Public Sub WartenBis(ByVal Bedingung As Func(Of Boolean), Optional ByVal Sekunden As Integer = 10)
+        Dim Ende As Date = Date.Now.AddSeconds(Sekunden)
+        Do Until Bedingung() Or Date.Now > Ende
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
 
     ''' <summary>Lets the Windows Forms messages of this thread run for a while.</summary>
     Public Sub Warten(ByVal Millisekunden As Integer)
@@ -106,17 +118,27 @@ Public Module Oberflaeche
                End Sub
     End Function
 
-    ''' <summary>Two presses of the left mouse button, as the lists count a double click.</summary>
-    Public Sub Doppelklick(ByVal Liste As Control)
+    ''' <summary>
+    ''' Two presses of the left mouse button on the selected line, as the lists count a double
+    ''' click.
+    ''' </summary>
+    Public Sub Doppelklick(ByVal Liste As ListBox)
         Dim Druck = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Liste.TopIndex = Liste.SelectedIndex
+        Dim Zeile As Rectangle = Liste.GetItemRectangle(Liste.SelectedIndex)
         For i As Integer = 1 To 2
-            Druck.Invoke(Liste, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            Druck.Invoke(Liste, New Object() {New MouseEventArgs(MouseButtons.Left, 1, Zeile.X + 5, Zeile.Y + 5, 0)})
         Next
     End Sub
 
     Public Function Zeilen(ByVal Liste As ListBox) As String()
         Return Liste.Items.Cast(Of Object)().Select(Function(Z) CStr(Z)).ToArray()
     End Function
+
+    ''' <summary>Selects the line of the list that ends with the text.</summary>
+    Public Sub Waehlen(ByVal Liste As ListBox, ByVal Text As String)
+        Liste.SelectedIndex = Array.FindIndex(Zeilen(Liste), Function(Z) Z.EndsWith(Text))
+    End Sub
 
     Public Function Element(Of T As Control)(ByVal F As Form, ByVal Name As String) As T
         Return CType(F.Controls.Find(Name, True)(0), T)
