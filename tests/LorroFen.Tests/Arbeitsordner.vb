@@ -54,6 +54,19 @@ Public Module Arbeitsordner
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs a test with the program started and the demo unit's setpoint file opened; the start
+    ''' screen and the open dialog are answered before the given answers.
+    ''' </summary>
+    Public Sub MitDatei(ByVal Ablauf As Action(Of LorroFen.Form1), ByVal ParamArray Antworten() As Action(Of Form))
+        Neu()
+        Ausfuehren(Sub()
+                       Dim Fenster As LorroFen.Form1 = Starten()
+                       Fenster.MenuItem3.PerformClick()
+                       Ablauf(Fenster)
+                   End Sub, New Action(Of Form)() {Ok, Datei("DEMO.SY0")}.Concat(Antworten).ToArray())
+    End Sub
+
     ''' <summary>Starts the program's main window there, the start screen answered with OK.</summary>
     Public Function Starten() As LorroFen.Form1
         ' A new start has fresh module variables; these are the ones an earlier test may leave set.

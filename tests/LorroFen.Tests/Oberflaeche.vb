@@ -94,11 +94,14 @@ Public Module Oberflaeche
         Return Sub(F) CType(F.Controls.Find(Name, True)(0), Button).PerformClick()
     End Function
 
-    ''' <summary>Answers a file dialog with a file name, as typed into it.</summary>
+    ''' <summary>
+    ''' Answers a file dialog with a file name, as typed into it; a name with a folder is taken
+    ''' from the working directory.
+    ''' </summary>
     Public Function Datei(ByVal Name As String) As Action(Of Form)
         Return Sub(F)
                    Dim Feld As ComboBox = F.Controls.OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown)
-                   Feld.Text = Name
+                   Feld.Text = If(Name.Contains("/"), IO.Path.GetFullPath(Name), Name)
                    F.Controls.OfType(Of Button)().First(Function(B) B.Text = "Open" Or B.Text = "Save").PerformClick()
                End Sub
     End Function
