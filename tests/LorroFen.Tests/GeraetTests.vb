@@ -68,6 +68,18 @@ Public Class GeraetTests
     End Sub
 
     <Fact>
+    Public Sub AenderungFragtErstNachDerIdentNummer()
+        MitGeraet(Sub(F, Einheit)
+                      Holen(F)
+                      Waehlen(F.ParameterFenster, "P03-Anlaufzeit")
+                      Doppelklick(F.ParameterFenster)
+                      Assert.Contains("   20.5 P03-Anlaufzeit", Zeilen(F.ParameterFenster))
+                      Assert.Equal(New Byte() {0, 205}, Einheit.Holen(&H106, 2))
+                  End Sub, Eingabe("TextBox1", "4171"), Eingabe("NumericUpDown1", "20.5"))
+        Assert.Equal(New String() {"Startbild", "Passwort", "Form3"}, Dialoge)
+    End Sub
+
+    <Fact>
     Public Sub FertigungsnummerVomGeraet()
         Dim Text As String = Nothing
         MitGeraet(Sub(F, Einheit)
