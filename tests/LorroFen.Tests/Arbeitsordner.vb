@@ -45,8 +45,13 @@ Public Module Arbeitsordner
     ''' the start screen is answered before the given answers.
     ''' </summary>
     Public Sub MitGeraet(ByVal Ablauf As Action(Of LorroFen.Form1, Geraet.Einheit), ByVal ParamArray Antworten() As Action(Of Form))
+        MitGeraetVomTyp("KSY041DEMO", Ablauf, Antworten)
+    End Sub
+
+    ''' <summary>The same with the stand-in of another unit type (stubs/Geraet/&lt;Typ&gt;.img).</summary>
+    Public Sub MitGeraetVomTyp(ByVal Typ As String, ByVal Ablauf As Action(Of LorroFen.Form1, Geraet.Einheit), ByVal ParamArray Antworten() As Action(Of Form))
         Neu()
-        Dim Einheit As Geraet.Einheit = Geraet("KSY041DEMO")
+        Dim Einheit As Geraet.Einheit = Geraet(Typ)
         Try
             Ausfuehren(Sub() Ablauf(Starten(), Einheit), New Action(Of Form)() {Ok}.Concat(Antworten).ToArray())
         Finally
