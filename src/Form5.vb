@@ -37,6 +37,7 @@ Public Class Form5
     Private Sub Form5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim intPos, intPos1 As Integer
 
+        bolFlag = False
         Button1.Text = strtexte(63)
 
         ' A value containing "---", such as the "----" from WertAnzeigenFF, has no number to show,

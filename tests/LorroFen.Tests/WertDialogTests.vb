@@ -46,20 +46,23 @@ Public Class WertDialogTests
         Assert.Equal({1D, 60D, 10D, 0.1D}, {Feld.Minimum, Feld.Maximum, Feld.Value, Feld.Increment})
     End Sub
 
+    ''' <summary>Cancel, and closing the window after an earlier dialog took a value.</summary>
     <Fact>
     Public Sub AbbrechenAendertNichts()
         MitDatei(Sub(F)
                      Aendern(F, "P03-Anlaufzeit")
-                     Assert.False(bolFlag)
                      Aendern(F, "P02-Nenndrehzahl")
                      Assert.False(bolFlag)
-                     Assert.Contains("   10.0 P03-Anlaufzeit", Zeilen(F.ParameterFenster))
+                     Aendern(F, "P09-Hysterese")
+                     Assert.False(bolFlag)
                      Assert.Contains("   1500 P02-Nenndrehzahl", Zeilen(F.ParameterFenster))
-                 End Sub, Eingabe("NumericUpDown1", "20", "Button1"),
+                     Assert.Contains("    2.5 P09-Hysterese", Zeilen(F.ParameterFenster))
+                 End Sub, Eingabe("NumericUpDown1", "20"),
                  Sub(D)
                      Element(Of NumericUpDown)(D, "NumericUpDown1").Text = "2000"
                      D.Close()
-                 End Sub)
+                 End Sub,
+                 Eingabe("NumericUpDown1", "7.5", "Button1"))
     End Sub
 
     <Fact>
