@@ -16,4 +16,26 @@ Public Class StartTests
                        Assert.Equal(Ordner, KonPfad)
                    End Sub, Ok)
     End Sub
+
+    ''' <summary>The start screen closes by itself at start; from Info > Version it waits for OK.</summary>
+    <Fact>
+    Public Sub StartbildUndVersion()
+        Arbeitsordner.Neu()
+        Dim Offen, BeimStartOffen As Boolean
+        Dim Text As String = Nothing
+        Ausfuehren(Sub() Arbeitsordner.Starten().MenuItem37.PerformClick(),
+                   Sub(S)
+                       Warten(4000)
+                       BeimStartOffen = S.Visible
+                   End Sub,
+                   Sub(S)
+                       Warten(4000)
+                       Offen = S.Visible
+                       Text = Element(Of Label)(S, "Label2").Text
+                       Ok(S)
+                   End Sub)
+        Assert.False(BeimStartOffen)
+        Assert.True(Offen)
+        Assert.StartsWith("Version ", Text)
+    End Sub
 End Class
