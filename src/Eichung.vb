@@ -14,10 +14,10 @@ Module Eichung
         SkalMax = 0
         SPWDatei()
         For k = 0 To SkalMax - 2 Step 2
-            Select Case ADbyte(k)
-                Case "1", "2"
+            Select Case CInt(ADbyte(k))
+                Case 1, 2
                     Anzahl = 2
-                Case "3"
+                Case 3
                     Anzahl = 6
                 Case Else
                     Anzahl = 12
