@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Asks for the project title of the parameter and connection lists; OK hands it back in
-''' TitelText with bolFlag True.
+''' TitelText with bolFlag True. Passwort inherits it.
 ''' </summary>
 Public Class Form12
     Inherits System.Windows.Forms.Form
@@ -16,8 +16,12 @@ Public Class Form12
         Label2.Text = TitelText
     End Sub
 
+    Protected Overridable Sub Nehmen(ByVal Eingabe As String)
+        TitelText = Eingabe
+    End Sub
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        TitelText = TextBox1.Text
+        Nehmen(TextBox1.Text)
         bolFlag = True
         Me.DialogResult = DialogResult.OK
     End Sub
