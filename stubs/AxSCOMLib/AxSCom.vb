@@ -35,6 +35,11 @@ Namespace AxSCOMLib
         Private posted As Boolean
         Private openFlag As Boolean
 
+        ''' <summary>Like the serial control, it shows nothing at run time.</summary>
+        Public Sub New()
+            Visible = False
+        End Sub
+
         Public Property CommPort As Short = 1
         Public Property Settings As String = "9600,N,8,1"
         Public Property InputMode As Integer
