@@ -1,23 +1,20 @@
 ''' <summary>
-''' Edits a stored text (codes 20 and 23). FTxt arrives as shown, " NN|" + 11 characters + "|" +
-''' the rest + "|"; OK hands back in FTxt the characters that the caller writes from ParaAdr on:
-''' the five bytes before the text unchanged, then the text padded with blanks.
+''' Edits a stored text (codes 20 and 23); the same dialog as Form12. FTxt arrives as shown,
+''' " NN|" + 11 characters + "|" + the rest + "|"; OK hands back in FTxt the characters that the
+''' caller writes from ParaAdr on: the five bytes before the text unchanged, then the text padded
+''' with blanks.
 ''' </summary>
 Public Class FText
-    Inherits System.Windows.Forms.Form
+    Inherits Form12
 
     Public Sub New()
         MyBase.New()
-        InitializeComponent()
+        TextBox1.Font = New System.Drawing.Font("Courier New", 9.75!)
     End Sub
 
     Private Sub FText_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Zeichen As String
 
-        bolFlag = False
-        Button1.Text = strtexte(63)
-        If TitelText.IndexOf("*") = 0 Then TitelText = TitelText.Remove(0, 1)
-        Label2.Text = TitelText
         Zeichen = FTxt.Substring(4, FTxt.Length - 5)
         If Zeichen.Length > 11 Then Zeichen = Zeichen.Remove(11, 1)
         TextBox1.MaxLength = Zeichen.Length
@@ -29,7 +26,7 @@ Public Class FText
         If AscW(e.KeyChar) > 126 Then e.Handled = True
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Protected Overrides Sub Nehmen(ByVal Eingabe As String)
         Dim D, i As Integer
         Dim Kopf As String = ""
 
@@ -37,13 +34,6 @@ Public Class FText
         For i = 0 To 4
             Kopf = Kopf & Chr(bytSollwert(D + i))
         Next
-        FTxt = Kopf & TextBox1.Text.PadRight(TextBox1.MaxLength)
-        bolFlag = True
-        Me.DialogResult = DialogResult.OK
-    End Sub
-
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        bolFlag = False
-        Me.DialogResult = DialogResult.Cancel
+        FTxt = Kopf & Eingabe.PadRight(TextBox1.MaxLength)
     End Sub
 End Class
