@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Asks for the project title of the parameter and connection lists; OK hands it back in
-''' TitelText with bolFlag True. Passwort inherits it.
+''' TitelText with bolFlag True. Passwort, FText and OrdnerSollwerte inherit it.
 ''' </summary>
 Public Class Form12
     Inherits System.Windows.Forms.Form

@@ -1,35 +1,28 @@
 ''' <summary>
-''' The folder for setpoint files: typed or browsed. OK hands it back in Sollwertpfad with bolFlag
-''' True; the caller rewrites ParaWin.cfg.
+''' The folder for setpoint files, typed or browsed; the same dialog as Form12 with a browse
+''' button. OK hands it back in Sollwertpfad with bolFlag True; the caller rewrites ParaWin.cfg.
 ''' </summary>
 Public Class OrdnerSollwerte
-    Inherits System.Windows.Forms.Form
+    Inherits Form12
+
+    Private WithEvents Button3 As New System.Windows.Forms.Button With {.Text = "...", .Location = New System.Drawing.Point(146, 54), .Size = New System.Drawing.Size(28, 23)}
 
     Public Sub New()
         MyBase.New()
-        InitializeComponent()
+        TextBox1.Width = 132
+        Controls.Add(Button3)
     End Sub
 
     Private Sub OrdnerSollwerte_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        bolFlag = False
-        Button1.Text = strtexte(63)
-        Label2.Text = TitelText
         TextBox1.Text = Sollwertpfad
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        FolderBrowserDialog1.SelectedPath = TextBox1.Text
-        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then TextBox1.Text = FolderBrowserDialog1.SelectedPath
+        Dim Ordner As New FolderBrowserDialog With {.SelectedPath = TextBox1.Text}
+        If Ordner.ShowDialog() = DialogResult.OK Then TextBox1.Text = Ordner.SelectedPath
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Sollwertpfad = TextBox1.Text
-        bolFlag = True
-        Me.DialogResult = DialogResult.OK
-    End Sub
-
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        bolFlag = False
-        Me.DialogResult = DialogResult.Cancel
+    Protected Overrides Sub Nehmen(ByVal Eingabe As String)
+        Sollwertpfad = Eingabe
     End Sub
 End Class
