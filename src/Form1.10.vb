@@ -134,12 +134,12 @@ Partial Public Class Form1
             Init.TelWert(6) = &H20
             Form.ShowDialog()
             ' Attempt 1 also needs reply code &H85 (133) in byte 3. Bytes 4 to 13 are then shown
-            ' as text, byte 15 as version, and bytes 17, 18 and 19 as day.month.200x.
+            ' as text, byte 15 as version, and bytes 17, 18 and 19 as day.month.(2000 + year).
             If Init.DatenFehler = 0 And Init.TelWert(3) = Val("&H85") Then  'Daten richtig
                 strAdr = vbCrLf & Chr(Init.TelWert(4)) & Chr(Init.TelWert(5)) & Chr(Init.TelWert(6)) & Chr(Init.TelWert(7))
                 strAdr = strAdr & Chr(Init.TelWert(8)) & Chr(Init.TelWert(9)) & Chr(Init.TelWert(10)) & Chr(Init.TelWert(11))
                 strAdr = strAdr & Chr(Init.TelWert(12)) & Chr(Init.TelWert(13)) & "Version " & Init.TelWert(15)
-                strAdr = strAdr & " / " & Init.TelWert(17) & "." & Init.TelWert(18) & ".200" & Init.TelWert(19)
+                strAdr = strAdr & " / " & Init.TelWert(17) & "." & Init.TelWert(18) & "." & (2000 + Init.TelWert(19))
                 MsgBox(Init.strtexte(102) & strAdr, MsgBoxStyle.Information, Init.strtexte(104))
                 InCfg()
             Else    'Pech gehabt!

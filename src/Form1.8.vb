@@ -102,6 +102,7 @@ Partial Public Class Form1
             TestIdent()
             Menu33()
             Menu34()
+            MenüFrei()
         End If
     End Sub
 
@@ -264,7 +265,7 @@ Partial Public Class Form1
 
         If bolFlag = True Then
             Dim Comm As String
-            ' A PortNummer outside 1 to 16 leaves Comm as Nothing.
+            ' A PortNummer outside 1 to 30 leaves Comm as Nothing.
             Select Case PortNummer
                 Case 1
                     Comm = "COM1"
@@ -298,6 +299,8 @@ Partial Public Class Form1
                     Comm = "COM15"
                 Case 16
                     Comm = "COM16"
+                Case 17 To 30
+                    Comm = "COM" & PortNummer
             End Select
 
             ' Holds up to 51 lines of the configuration file.

@@ -139,7 +139,7 @@ Partial Public Class Form1
             sfd.FileName = TitelText
             sfd.Filter = "Parameterliste (*.ANS)|*.ANS"
 
-            sfd.ShowDialog()
+            If sfd.ShowDialog() <> DialogResult.OK Then sfd.FileName = ""
             If sfd.FileName <> "" Then
                 Dim File As String
                 File = sfd.FileName

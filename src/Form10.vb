@@ -8,6 +8,7 @@ Partial Public Class Form10
 
     Private Sub Form10_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        bolFlag = False
         ' Port in use when the dialog opened, compared on OK to report a change.
         PortNummerAlt = PortNummer
         ComboBox1.Items.Clear()

@@ -27,9 +27,9 @@ Partial Module Kennungen
             ' EADR is the byte offset into bytSollwert. It is the parameter address minus the AdrH
             ' page, so "0dc0" with AdrH "0d" gives 192.
             EADR = CInt(CInt("&H" & strT) - Val("&H" & AdrH) * 256)
-            ' Two decimals are kept by scaling by 100. Negatives wrap to two's complement, so -1.5
-            ' becomes -150, then 65386, giving HighB 255 and LowB 106.
-            i = (CInt(sinNeuesSoll * 100))
+            ' Stored as value x 10000, as WertAnzeigen0D reads it, so 2.00 becomes 20000. Negatives
+            ' wrap to two's complement.
+            i = (CInt(sinNeuesSoll * 10000))
             If i < 0 Then
                 i = i + 65535 + 1
             End If

@@ -3,6 +3,7 @@ Partial Public Class SpracheWahl
     Public SpracheAlt As String
 
     Private Sub Spache_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        bolFlag = False
         Button1.Text = strtexte(63)
         SpracheAlt = Sprache
         ComboBox1.Items.Clear()

@@ -45,6 +45,19 @@ Public Class Abgleich91Tests
         Return Tuple.Create(Adresse, Werte)
     End Function
 
+    ''' <summary>Abgleich follows an ident number typed after the parameters were read, both ways.</summary>
+    <Fact>
+    Public Sub AbgleichFolgtDerIdentNummer()
+        MitGeraetVomTyp(Typ, Sub(F, Einheit)
+                                 F.MenuItem7.PerformClick()
+                                 WartenBis(Function() F.ParameterFenster.Visible)
+                                 F.MenuItem16.PerformClick()
+                                 Assert.True(F.MenuItem29.Visible)
+                                 F.MenuItem16.PerformClick()
+                                 Assert.False(F.MenuItem29.Visible)
+                             End Sub, Eingabe("TextBox1", Factory), Eingabe("TextBox1", "1111"))
+    End Sub
+
     <Fact>
     Public Sub KundeGleichtAbUndSchreibtDenKundensatz()
         MitGeraetVomTyp(Typ, Sub(F, Einheit)

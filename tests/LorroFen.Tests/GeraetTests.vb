@@ -140,25 +140,31 @@ Public Class GeraetTests
         Assert.Empty(Meldungen)
     End Sub
 
-    <Fact>
-    Public Sub SchnittstelleWaehlen()
+    ''' <summary>The stand-in answers on COM1 and COM17; the port chosen goes into ParaWin.cfg.</summary>
+    <Theory>
+    <InlineData(0, "COM1")>
+    <InlineData(1, "COM17")>
+    Public Sub SchnittstelleWaehlen(ByVal Wahl As Integer, ByVal Port As String)
         Arbeitsordner.Neu()
         IO.File.WriteAllText("ParaWin.cfg", IO.File.ReadAllText("ParaWin.cfg").Replace("COM1" & vbCrLf, "COM3" & vbCrLf))
         Dim Einheit = Arbeitsordner.Geraet("KSY041DEMO")
+        Environment.SetEnvironmentVariable("SCOM_COM17", Environment.GetEnvironmentVariable("SCOM_COM1"))
         Dim Liste As String() = Nothing
         Try
             Ausfuehren(Sub() Arbeitsordner.Starten().MenuItem22.PerformClick(), Ok,
                        Sub(D)
                            Dim Ports As ComboBox = Element(Of ComboBox)(D, "ComboBox1")
-                           WartenBis(Function() Ports.Items.Count > 0)
+                           WartenBis(Function() Ports.Items.Count > 1)
                            Liste = Ports.Items.Cast(Of String).ToArray()
+                           Ports.SelectedIndex = Wahl
                            Klick("OK")(D)
                        End Sub)
         Finally
+            Environment.SetEnvironmentVariable("SCOM_COM17", Nothing)
             Einheit.Stoppen()
         End Try
-        Assert.Equal({"COM 1"}, Liste)
-        Assert.Equal("COM1", IO.File.ReadAllLines("ParaWin.cfg")(2))
+        Assert.Equal({"COM 1", "COM 17"}, Liste)
+        Assert.Equal(Port, IO.File.ReadAllLines("ParaWin.cfg")(2))
     End Sub
 
     <Fact>

@@ -104,6 +104,17 @@ Public Class ParameterDateiTests
     End Sub
 
     <Fact>
+    Public Sub AnschlussAbbrechenSchreibtNichts()
+        Arbeitsordner.Neu()
+        Ausfuehren(Sub()
+                       Dim F As Form1 = Arbeitsordner.Starten()
+                       Oeffnen(F)
+                       F.MenuItem42.PerformClick()
+                   End Sub, Ok, Datei("DEMO.SY0"), Eingabe("TextBox1", "Pumpwerk"), Abbrechen)
+        Assert.Empty(IO.Directory.GetFiles(".", "Pumpwerk*", IO.SearchOption.AllDirectories))
+    End Sub
+
+    <Fact>
     Public Sub ParameterlisteZumDruckerNachDemTitel()
         Arbeitsordner.Neu()
         Ausfuehren(Sub()

@@ -18,6 +18,7 @@ Public Class WertDialogTests
     <InlineData("P12-Abschaltverzoegerung", "12.5", "   12.5", "Form3")>
     <InlineData("P04-Nennfrequenz", "55.55", "  55.55", "Komma2")>
     <InlineData("P07-Spannungsoffset", "-2.25", "  -2.25", "Komma2")>
+    <InlineData("P11-Verstaerkung", "2", "   2.00", "Komma2")>
     <InlineData("P14-Fuehlerkennlinie", "1.234", "  1.234", "Komma3")>
     <InlineData("P10-Wartungsintervall", "1230", "   1230", "Form7")>
     Public Sub NeuerWertErscheintInDerListe(ByVal Parameter As String, ByVal Neu As String, ByVal Anzeige As String, ByVal Dialog As String)
