@@ -196,6 +196,21 @@ Partial Public Class Form1
 
         sfStringformat.Trimming = StringTrimming.Word
 
+        ' Mono draws on the printer as if in 1/72 inch and clips to the layout rectangle at that
+        ' scale: there each line is drawn at a point, scaled to 1/100 inch, one page of the text
+        ' (58 lines, a blank, "Seite n") a sheet.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim Zeilen() As String = Split(StringToPrint, vbCrLf)
+            e.Graphics.ScaleTransform(0.72F, 0.72F)
+            Do While intLines < Zeilen.Length And intLines < 60
+                e.Graphics.DrawString(Zeilen(intLines), PrintFont, Brushes.Black, recRectangle.Left, recRectangle.Top + intLines * PrintFont.GetHeight(e.Graphics))
+                intLines += 1
+            Loop
+            e.HasMorePages = intLines < Zeilen.Length
+            If e.HasMorePages Then StringToPrint = String.Join(vbCrLf, Zeilen, intLines, Zeilen.Length - intLines)
+            Exit Sub
+        End If
+
         ' MeasureString puts in intChars how much of the remaining text fits on this page. The
         ' rest stays in StringToPrint for the next PrintPage call, so StringToPrint is used up and
         ' a new print needs Drucken to fill it again.
