@@ -16,7 +16,14 @@ Public Class Bedienung
         Me.Text = strtexte(49)
         Try
             If Not IO.File.Exists(Datei) Then Throw New IO.FileNotFoundException(Datei)
-            Process.Start(Datei)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Process.Start(Datei)
+            Else
+                ' Elsewhere xdg-open hands the file to the viewer; it ends at once, not 0, when none
+                ' can be started.
+                Dim Viewer As Process = Process.Start(New ProcessStartInfo("xdg-open", """" & Datei & """") With {.UseShellExecute = False})
+                If Viewer.WaitForExit(1000) AndAlso Viewer.ExitCode <> 0 Then Throw New InvalidOperationException(Datei)
+            End If
         Catch
             MsgBox(strtexte(136), MsgBoxStyle.Exclamation, "ParaWin")
         End Try
