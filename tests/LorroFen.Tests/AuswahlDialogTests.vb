@@ -117,23 +117,29 @@ Public Class AuswahlDialogTests
                   Eingabe("ListBox1", "Netzausfall"), Eingabe("TextBox1", "Neu"))
     End Sub
 
+    ''' <summary>The lines of P18 (Kenn D0) and P19 (DF) follow the voltage system chosen.</summary>
     <Fact>
     Public Sub NetzUndGeneratorspannung()
         Dim Angebot As String() = Nothing
         MitDatei(Sub(F)
+                     Dim Spannungen = Function() Zeilen(F.ParameterFenster).Where(Function(Z) Z.Contains("spannung Abschaltgrenze")).ToArray()
+                     Assert.Equal({"    207 P18-Netzspannung Abschaltgrenze", "    207 P19-Generatorspannung Abschaltgrenze"}, Spannungen())
                      SpgFaktorN = 60
                      SpgFaktorG = 250
                      F.MenuItem9.PerformClick()
-                     Assert.Equal(138, SpgFaktorN)
+                     Assert.Equal(240, SpgFaktorN)
                      F.MenuItem10.PerformClick()
                      Assert.Equal(250, SpgFaktorG)
+                     Assert.Equal({"    360 P18-Netzspannung Abschaltgrenze", "    375 P19-Generatorspannung Abschaltgrenze"}, Spannungen())
+                     F.MenuItem10.PerformClick()
+                     Assert.Equal({"    360 P18-Netzspannung Abschaltgrenze", "     90 P19-Generatorspannung Abschaltgrenze"}, Spannungen())
                  End Sub,
                  Sub(D)
                      Angebot = Zeilen(Element(Of ListBox)(D, "ListBox1"))
                      Assert.Equal("3 x 100 Volt", Gewaehlt(D))
-                     Eingabe("ListBox1", "230 / 400 Volt")(D)
+                     Eingabe("ListBox1", "3 x 400 Volt")(D)
                  End Sub,
-                 Eingabe("ListBox1", "3 x 400 Volt", "Button1"))
+                 Eingabe("ListBox1", "3 x 400 Volt", "Button1"), Eingabe("ListBox1", "3 x 100 Volt"))
         Assert.Equal({"3 x 100 Volt", "230 / 400 Volt", "3 x 400 Volt", "127 / 230 Volt"}, Angebot)
     End Sub
 End Class
