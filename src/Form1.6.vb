@@ -198,9 +198,11 @@ Partial Public Class Form1
 
         ' Mono draws on the printer as if in 1/72 inch and clips to the layout rectangle at that
         ' scale: there each line is drawn at a point, scaled to 1/100 inch, one page of the text
-        ' (58 lines, a blank, "Seite n") a sheet.
+        ' (58 lines, a blank, "Seite n") a sheet. All sheets share one Graphics, which keeps its
+        ' transform, so the scale is set anew on each.
         If Type.GetType("Mono.Runtime") IsNot Nothing Then
             Dim Zeilen() As String = Split(StringToPrint, vbCrLf)
+            e.Graphics.ResetTransform()
             e.Graphics.ScaleTransform(0.72F, 0.72F)
             Do While intLines < Zeilen.Length And intLines < 60
                 e.Graphics.DrawString(Zeilen(intLines), PrintFont, Brushes.Black, recRectangle.Left, recRectangle.Top + intLines * PrintFont.GetHeight(e.Graphics))
