@@ -156,7 +156,9 @@ Public Class Abgleich
             Case 17     '-2k...+2k-800 Digits
                 VariNeg(10)
             Case 18     'DigE intern
+                Exit Sub
             Case 19     'DigE extern
+                Exit Sub
             Case 20     'Ntc 3...100 kOhm
                 Ntc()
             Case 21     'Ntc 0..500kOhm-8000 Digits
@@ -1031,6 +1033,7 @@ Fertig:
         TelWert(13) = LowB
 
         TestTel.ShowDialog()
+        If DatenFehler <> 0 Then MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
         GoTo Fertig
 Fehler:
         MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")

@@ -69,6 +69,7 @@ Public Class Abgleich91
         If bolFlag = False Then
             MsgBox(strtexte(41), MsgBoxStyle.Exclamation)
             Ende()
+            Exit Sub
         End If
 
         AStep = 0
@@ -160,6 +161,7 @@ Public Class Abgleich91
                 If DatenFehler <> 0 Then
                     Fehl = strtexte(41) + vbCrLf + strtexte(63)
                     Ende()
+                    GoTo Fehler
                 End If
                 GoTo Okay
             Else
@@ -170,6 +172,7 @@ Public Class Abgleich91
             If DatenFehler <> 0 Then
                 Fehl = strtexte(41) + vbCrLf + strtexte(63)
                 Ende()
+                GoTo Fehler
             End If
             index = "&H" & ADmin(AStep)
             ' Type 1 reads one byte, type 3 three single bytes, type 6 three 16-bit values high
@@ -215,6 +218,7 @@ Public Class Abgleich91
                 If DatenFehler <> 0 Then
                     Fehl = strtexte(41) + vbCrLf + strtexte(63)
                     Ende()
+                    GoTo Fehler
                 End If
                 If ADbyte(AStep) <> "12" Then
                     Exit Do
@@ -391,7 +395,7 @@ Public Class Abgleich91
 
         End If
 ' Fehler falls through to Okay, so a failed check still moves on to the next step instead of
-' repeating it.
+' repeating it. A failed exchange has called Ende before, so the dialog closes.
 Fehler:
         MsgBox(Fehl, MsgBoxStyle.Exclamation, "ParaWin")
 Okay:
@@ -421,8 +425,8 @@ Okay:
         End If
     End Sub
     ''' <summary>
-    ''' Ende only sets DialogResult. The caller keeps running to its end, and the modal form closes
-    ''' once the handler returns.
+    ''' Ende only sets DialogResult, and the modal form closes once the handler returns. Callers
+    ''' that must not go on leave with Exit Sub after it.
     ''' </summary>
     Private Sub Ende()
         Me.DialogResult = DialogResult.OK
@@ -437,6 +441,8 @@ Okay:
         bolFlag = False
         MerkmaleHolen(sKapFile)
         If bolFlag = True Then
+            ' Only a complete step list below sets bolFlag again.
+            bolFlag = False
             Dim datei As String
             Dim i As Short
             Dim x As Short
@@ -593,7 +599,7 @@ Weiter:
                 GoTo ENDE
 
 Einserrror:
-9997:           MsgBox("Error K4, ; missing in " & strParameterText(I1) & vbCrLf & sKapFile, MsgBoxStyle.Exclamation, "ParaWin")
+9997:           MsgBox("Error K4, ; missing in " & strIstwertText(I1) & vbCrLf & sKapFile, MsgBoxStyle.Exclamation, "ParaWin")
                 FileClose(1)
 
             End If
@@ -617,6 +623,7 @@ ENDE:
         TelWert(4) = HighA
         TelWert(5) = LowA
         form.ShowDialog()
+        form.Dispose()
     End Sub
 
     Private Sub PhaseLaden()

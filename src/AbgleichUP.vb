@@ -300,7 +300,7 @@ Module AbgleichUP
 
             Exit Sub
 ErrorBack3:
-9997:       MsgBox("Error K4, ; missing in " & strParameterText(i) & vbCrLf & strSPWFile, 48, "ParaWin") 'meldung für user
+9997:       MsgBox("Error K4, ; missing in " & strIstwertText(i) & vbCrLf & strSPWFile, 48, "ParaWin") 'meldung für user
             FileClose(1)
 
             Exit Sub

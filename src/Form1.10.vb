@@ -430,8 +430,8 @@ Partial Public Class Form1
             If TextBox1.Text <> "" Then
                 Dim Ad As Integer
 
-                ' Text is read as hex, e.g. "AE" gives 174.
-                Ad = CType("&H" & TextBox1.Text, Integer)
+                ' Text is read as hex, e.g. "AE" gives 174. Text that is no hex number gives 0.
+                Ad = Val("&H" & TextBox1.Text)
                 ' Only 1 to 255 is taken. 0 or larger values close the box and keep the old
                 ' address.
                 If Ad > 0 And Ad < 256 Then Init.SlaveAdress = CType(Ad, Byte)
@@ -513,7 +513,8 @@ Partial Public Class Form1
         Dim Ind As Integer
 
         ' The number after ";" becomes the current group, e.g. "Ausgang;12" gives Aktgrp 12.
-        ' Without ";", Aktgrp keeps its previous value.
+        ' Without ";", Aktgrp keeps its previous value, as it does while no line is selected.
+        If ParaWahl.SelectedIndex < 0 Then Exit Sub
         StrTeil = Init.Gruppe(ParaWahl.SelectedIndex)
         Ind = StrTeil.IndexOf(";")
         If Ind > 0 Then

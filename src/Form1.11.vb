@@ -4,8 +4,7 @@ Partial Public Class Form1
     Private Sub WertNehmen()
         Dim oberesElement As Integer
         ' The scroll position is saved because both redraw routines below can move the list. It is
-        ' restored only after a value was offered for input, since the password failure path jumps
-        ' past the restore.
+        ' restored at the end, also after the password failure path.
         oberesElement = ParameterFenster.TopIndex
         ' Auswahl must be set before Enter does anything. Escape clears it, and the end of this
         ' routine always clears it, so each value change needs a fresh selection.
@@ -141,9 +140,9 @@ Partial Public Class Form1
             End If
 
         End If
-        ParameterFenster.TopIndex = oberesElement
 
-1000:    Auswahl = False
+1000:   ParameterFenster.TopIndex = oberesElement
+        Auswahl = False
         ' When actual values are shown, they are fetched once here and the IntDatenholen timer is
         ' then switched off.
         If IstWerteOn = True Then

@@ -46,6 +46,7 @@ Partial Public Class Form1
                     FileOK = True
                 Catch exp As Exception
                     FileOK = False
+                    MsgBox(exp.Message, MsgBoxStyle.Exclamation, "ParaWin")
                 End Try
             End If
         End If
@@ -282,7 +283,7 @@ Partial Public Class Form1
             Next i
             Daten1.Close()
             fs.Close()
-        Else
+        ElseIf F0.FileName <> "" Then
             Try
 
                 ' Binary mode writes over the existing file from the start. Bytes past Wort32 in a
@@ -294,6 +295,7 @@ Partial Public Class Form1
                 FileClose(1)
             Catch exp As Exception
                 FileClose(1)
+                MsgBox(exp.Message, MsgBoxStyle.Exclamation, "ParaWin")
             Finally
                 FileClose(1)
             End Try
@@ -452,9 +454,9 @@ Partial Public Class Form1
             Exit Sub
         End If
         StringTemp = AnaAdresse
-        ' Remove(2, 2) below needs at least four characters. A three-digit address gets one
-        ' leading zero, e.g. "1A0" becomes "01A0".
-        If Len(AnaAdresse) < 4 Then AnaAdresse = "0" & AnaAdresse
+        ' Remove(2, 2) below needs at least four characters. A shorter address gets leading
+        ' zeros, e.g. "1A0" becomes "01A0" and "A0" becomes "00A0".
+        If Len(AnaAdresse) < 4 Then AnaAdresse = AnaAdresse.PadLeft(4, "0"c)
         StringTemp = AnaAdresse
         Dim StringTemp1 As String = StringTemp
         StringTemp = StringTemp.Remove(2, 2)

@@ -363,6 +363,7 @@ Partial Public Class Form1
                 End While
             Catch
                 MsgBox("Can't open or write to file " & strDATEI, MsgBoxStyle.Exclamation, "ParaWin")
+                FileClose(1)
                 Exit Sub
             End Try
             FileClose(1)
@@ -426,6 +427,7 @@ Partial Public Class Form1
                 End While
             Catch
                 MsgBox("Can't open or write to file " & strDATEI, MsgBoxStyle.Exclamation, "ParaWin")
+                FileClose(1)
                 Exit Sub
             End Try
             FileClose(1)

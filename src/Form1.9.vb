@@ -98,6 +98,7 @@ Partial Public Class Form1
                 Loop
             Catch
                 MsgBox("Can't open or write to file " & Datei, MsgBoxStyle.Exclamation, "ParaWin")
+                FileClose(1)
                 Exit Sub
             End Try
             FileClose(1)
@@ -340,7 +341,7 @@ Partial Public Class Form1
                 If Hex30Geholt = False Then Hex30Kennung()    'Pruefe spezifisch Windows for Slave
                 If Hex30Geholt = False Then
                     MsgBox(strtexte(52), MsgBoxStyle.Exclamation, "ParaWin") ' SD Security: No Gen File found !
-                    GoTo Ende
+                    GoTo Fehler
                 End If
 
                 DName = KonPfad & "/A70-" & strProgrammtype & DateiKennung & ".KPA"
@@ -356,7 +357,7 @@ Partial Public Class Form1
                 If Hex30Geholt = False Then Hex30Kennung()
                 If Hex30Geholt = False Then
                     MsgBox(strtexte(52), MsgBoxStyle.Exclamation, "ParaWin") ' SD Security: No Gen File found !
-                    GoTo Ende
+                    GoTo Fehler
                 End If
                 DName = KonPfad & "\" & strProgrammtype & DateiKennung & ".KPA"
             End If
@@ -375,7 +376,7 @@ Partial Public Class Form1
             FileOpen(1, DName, OpenMode.Input)    '1 zum Lesen öffnen
         Catch
             MsgBox("Error M3 " & strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
-            GoTo Ende
+            GoTo Fehler
         End Try
         Dim ZeilenNr As Short = 0
         Dim ZeilenNr2 As Short = 0
@@ -387,7 +388,7 @@ Partial Public Class Form1
         If EOF(1) Then
             MsgBox("Label 'PrintStart:' missing in file " & strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
             FileClose(1)
-            GoTo Ende
+            GoTo Fehler
         End If
 
         i = 1
@@ -414,6 +415,11 @@ Partial Public Class Form1
             i += 1
         Loop Until EOF(1) Or S = "PrintEnd:"
         i -= 1
+        GoTo Ende
+Fehler:
+        ' Without the text, AnschlussDrucken gets one empty line and no stale one.
+        i = 1
+        Anschluss(1) = ""
 Ende:
         FileClose(1)
         ' AnschlussDrucken prints Anschluss(1) up to Anschluss(PrintZahl - 1).
@@ -557,6 +563,7 @@ Ende:
                     If bu <> TelWert(0) Then
                         DatenFehler = 1
                         DatenVKEnde()
+                        Exit Sub
                     End If
 
                     NeuesZ = True

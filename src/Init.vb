@@ -331,7 +331,7 @@ Module Init
 			' n, e.g. parameter 3 reads byte &H23.
 			If Dateityp.IndexOf(".ANI") <> -1 And Zähler < 16 Then
 				Dim AnaNmr As Integer = bytSollwert(CInt(Val("&H20") + Zähler))
-				strParameterText(Zähler) = strParameterText(Zähler) + AnaFunkText(AnaNmr)
+				If AnaNmr <= UBound(AnaFunkText) Then strParameterText(Zähler) = strParameterText(Zähler) + AnaFunkText(AnaNmr)
 			End If
 			Zähler2 = Zähler2 + 1
 			Zähler = Zähler + 1
@@ -504,9 +504,9 @@ Ende:
 				' Two-digit values above 80 go to the 1900s, e.g. 95 gives "1995".
 				If Jahr > "80" Then Jahr = "19" + Jahr Else Jahr = "20" + Jahr
 				strProgrammtype = CStr(Kennbytes(23))
-				Do
+				Do While Len(strProgrammtype) < 3
 					strProgrammtype = "0" + strProgrammtype
-				Loop While Len(strProgrammtype) < 3
+				Loop
 				strProgrammVersion = CStr(Kennbytes(24))
 				strFertigungsDatum = Tag + "." + Monat + "." + Jahr 'ab hier Feldbus!!!
 				Tag = CStr(Kennbytes(25))
@@ -521,9 +521,9 @@ Ende:
 				' &HA0 is 0 or 255.
 				If bytSollwert(&HA0) <> 0 And bytSollwert(&HA0) <> 255 Then
 					strProgrammtype = CStr(bytSollwert(&HA0))
-					Do
+					Do While Len(strProgrammtype) < 3
 						strProgrammtype = "0" + strProgrammtype
-					Loop While Len(strProgrammtype) < 3
+					Loop
 					strProgrammVersion = CStr(bytSollwert(&HA1))
 					Tag = CStr(bytSollwert(&HA2))
 					Monat = CStr(bytSollwert(&HA3))
@@ -561,15 +561,16 @@ Ende:
 					Dim Dialog As New Form9
 					Dim DR As DialogResult
 					DR = Dialog.ShowDialog()
+					Dialog.Dispose()
 					If DatenFehler = 0 Then Exit For
 				Next A
 				If A = 3 Then MsgBox(strtexte(41), 48, "ParaWin") : GoTo Ende
 
 				' Reply bytes 4 to 8 hold type, version, day, month and year.
 				strProgrammtype = CStr(TelWert(4))
-				Do
+				Do While Len(strProgrammtype) < 3
 					strProgrammtype = "0" + strProgrammtype
-				Loop While Len(strProgrammtype) < 3
+				Loop
 				strProgrammVersion = CStr(TelWert(5))
 				Tag = CStr(TelWert(6))
 				Monat = CStr(TelWert(7))
@@ -619,9 +620,9 @@ weiter:
 						SpgFaktorN = bytSollwert(&H7F)
 						A = bytSollwert(&H7E)
 						E = ""
-						If A And 1 = 1 Then E = E + "U "
-						If A And 256 = 256 Then E = E + "F "
-						If A And 65536 = 65536 Then E = E + "V "
+						If (A And 1) = 1 Then E = E + "U "
+						If (A And 2) = 2 Then E = E + "F "
+						If (A And 4) = 4 Then E = E + "V "
 						KennungKnae = E
 					ElseIf ParamAusDatei = False Then
 						For A = 0 To 2
@@ -636,15 +637,16 @@ weiter:
 							Dim Dialog As New Form9
 							Dim DR As DialogResult
 							DR = Dialog.ShowDialog()
+							Dialog.Dispose()
 							If DatenFehler = 0 Then Exit For
 						Next A
 						If A = 3 Then MsgBox(strtexte(41), 48, "ParaWin") : GoTo Ende
 						SpgFaktorN = TelWert(5)
 						A = TelWert(4)
 						E = ""
-						If A And 1 = 1 Then E = E + "U "
-						If A And 256 = 256 Then E = E + "F "
-						If A And 65536 = 65536 Then E = E + "V "
+						If (A And 1) = 1 Then E = E + "U "
+						If (A And 2) = 2 Then E = E + "F "
+						If (A And 4) = 4 Then E = E + "V "
 						KennungKnae = E
 					End If
 				Else
@@ -730,6 +732,7 @@ Ende:
 		PosPunkt = strSollIst.IndexOf(StrPunkt)
 		If PosPunkt = -1 Then strSollIst = strSollIst + StrPunkt + "000" : GoTo Ende
 		StrLen = Len(strSollIst)
+		If PosPunkt = StrLen - 3 Then strSollIst = strSollIst + "0"
 		If PosPunkt = StrLen - 2 Then strSollIst = strSollIst + "00"
 		StrLen = Len(strSollIst)
 		If PosPunkt = StrLen - 1 Then strSollIst = strSollIst + "0"
@@ -804,6 +807,7 @@ Ende:
 				Rest = MomZeile.Remove(0, HK + 1)
 				K = CShort(Rest.Length)
 				HK = CShort(Rest.IndexOf(","))
+				If HK < 1 Then MsgBox("Error 5" + A + "End:", 48, "ParaWin") : FileClose(1) : GoTo Ende2
 				IstOffset(Zähler2) = Rest.Remove(HK, K - HK).ToUpper
 				IstKenn(Zähler2) = Rest.Remove(0, HK + 1)
 				' RelTexte gets the zero-based line number and returns its text in strSollIst,
@@ -811,7 +815,7 @@ Ende:
 				If A = "IstRel" And Rest <> "00,00" Then RelTexte(Zähler3) : strIstwertText(Zähler3) = strIstwertText(Zähler3) + strSollIst
 				If Dateityp.IndexOf(".ANI") <> -1 And Zähler3 < 16 And Rest <> "00,00" Then
 					Dim AnaNmr As Integer = bytSollwert(CInt(Val("&H20") + Zähler3))
-					strIstwertText(Zähler3) = strIstwertText(Zähler3) + AnaFunkText(AnaNmr)
+					If AnaNmr <= UBound(AnaFunkText) Then strIstwertText(Zähler3) = strIstwertText(Zähler3) + AnaFunkText(AnaNmr)
 				End If
 				Zähler2 = CShort(Zähler2 + 1)
 				Zähler3 = CShort(Zähler3 + 1)

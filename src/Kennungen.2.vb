@@ -189,7 +189,8 @@ Partial Module Kennungen
         End If
         Pm = ParaMin(NmrSollwert)
         ' The code "GA" stands for the limits 1 to 240 and is open only to Customer users. The
-        ' limit texts are replaced so that SWText shows the numbers.
+        ' limit texts are replaced so that SWText shows the numbers; the code goes back after the
+        ' dialog.
         If ParaMin(NmrSollwert) = "GA" Then ' für BLVRA Anwendung
             If IdentUser <> Customer Then
                 MsgBox(strtexte(137), 48, "ParaWin")
@@ -210,6 +211,7 @@ Partial Module Kennungen
         SollformT = New Form5 ' Das Label- Objekt SollformT erzeugen
         HexByte = True
         SollformT.ShowDialog() ' Label anzeigen
+        ParaMin(NmrSollwert) = Pm
 
         If bolFlag = True Then ' Abbruch mit ESC ?
 

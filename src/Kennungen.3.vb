@@ -69,7 +69,7 @@ Partial Module Kennungen
         End If
 
         If C >= 32768 Then
-            C = C - 32768
+            C = C - 65536
             pre = "i"
         End If
         rund = CInt(C / 100)

@@ -364,7 +364,7 @@ Partial Module Kennungen
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         WertAnzeigenD2(ParaAdr(NmrSollwert), "")
         tmp = strSollIst.IndexOf("+/-")
-        If tmp <> 0 Then
+        If tmp <> -1 Then
             strSollIst = strSollIst.Remove(0, tmp + 3)
         End If
         HexByte = False

@@ -12,8 +12,8 @@ Partial Module Kennungen
         End If
         If B <> "" Then
             ' This compares text, not numbers, so the threshold only holds when B is four
-            ' uppercase hex digits.
-            If B >= "F000" Then
+            ' uppercase hex digits. A zero raw value shows 0 as well.
+            If B >= "F000" Or Val("&H" & B) = 0 Then
                 strSollIst = "0"
                 Länge()
             Else
@@ -149,7 +149,7 @@ Partial Module Kennungen
                 Sollwert = 250000 / MyI
             End If
             If Datei.IndexOf("A70-018") <> -1 Then
-                Sollwert = 2500000 / MyI
+                Sollwert = 250000 / MyI
             End If
             MyI = Sollwert
             strSollIst = MyI

@@ -235,9 +235,15 @@ Partial Module Kennungen
         Dim form As Komma2
 
 
-        ' Only .STW files load Freq in this routine; for other types it stays 0.
+        ' Freq comes from the same bytes as in WertAnzeigenDC; for other types it stays 0.
         If Not (Dateityp.IndexOf(".STW") = -1) Then
             Freq = bytSollwert(CInt("&H2C")) * 256 + bytSollwert(CInt("&H2D"))
+        End If
+        If Not (Dateityp.IndexOf(".NAE") = -1) Then
+            Freq = bytSollwert(CInt("&H3C")) * 256 + bytSollwert(CInt("&H3D"))
+        End If
+        If Not (Dateityp.IndexOf(".1KE") = -1) Or Not (Dateityp.IndexOf(".2KE") = -1) Then
+            Freq = bytSollwert(CInt("&H76")) * 256 + bytSollwert(CInt("&H77"))
         End If
         Halb = StrParameterText(NmrSollwert)
         Punkt = Halb.IndexOf("-")
@@ -265,8 +271,8 @@ Partial Module Kennungen
             ' then 25000000 / 4000 = 6250, so the offset is 6250 - 5000 = 1250. That is sent as
             ' HighB 4 and LowB 226.
             Zahl = (((Punkt * 5000) / Freq) - sinNeuesSoll)
-            ' A zero difference would divide by zero below, so nothing is sent or stored then.
-            If Not (Zahl = 0) Then
+            ' A zero difference or no Freq would divide by zero, so nothing is sent or stored then.
+            If Not (Zahl = 0) And Freq <> 0 Then
                 Zahl2 = (Punkt * 5000) / Zahl
                 Zahl = Zahl2 - Freq
                 Punkt = CInt(Zahl)

@@ -22,6 +22,8 @@ Partial Module Kennungen
         strHex = ParaAdr(NmrSollwert)
 
         '-----------------------Soll_Max berechnen
+        ' Without the Summierungsverstärkung branch below, the minimum is 0.
+        sinSWmin = 0
         If strHex = "017A" Then
 
             ' The maximum is a big-endian word with the high byte at &H74 and the low byte at
@@ -100,7 +102,7 @@ Partial Module Kennungen
                     sinSWmax = Byteber
                 End If
             End If
-            If (bytSollwert(&H6F) And 48) Then
+            If (bytSollwert(&H6F) And 192) Then
                 'Summierungsverstärkung
                 ByteberP = bytSollwert(Val("&H40"))
                 ByteberN = bytSollwert(Val("&H41"))
@@ -118,8 +120,8 @@ Partial Module Kennungen
                 End If
             End If
         End If
-        ' sinSWmin and sinSWmax are shared. When a branch above is skipped, they keep the values
-        ' from the previous call.
+        ' sinSWmin starts at 0 above. sinSWmax is shared: when its branch is skipped, it keeps the
+        ' value from the previous call.
         If sinSWmin < 0 Then sinSWmin = 0
         ParaMin(NmrSollwert) = sinSWmin
         ParaMax(NmrSollwert) = sinSWmax

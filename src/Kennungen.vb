@@ -228,13 +228,14 @@ Anzeigen:
             idx = CInt(sinNeuesSoll)
             If ParaMin(NmrSollwert) = "S6" Then
                 ' The baud rate is turned into a one-byte code, and only that byte is written. An
-                ' unlisted entry keeps the number as typed.
+                ' unlisted entry is rejected without writing, as for C0 below.
                 Select Case sinNeuesSoll
                     Case "1200" : idx = 210
                     Case "2400" : idx = 201
                     Case "4800" : idx = 192
                     Case "15625" : idx = 18
                     Case "62500" : idx = 0
+                    Case Else : MsgBox("Factor is wrong.", 16) : Exit Sub
                 End Select
                 DWert1 = idx
                 If ParamAusDatei = 0 Then
@@ -251,6 +252,7 @@ Anzeigen:
                     Case "4800" : idx = 201
                     Case "9600" : idx = 192
                     Case "62500" : idx = 9
+                    Case Else : MsgBox("Factor is wrong.", 16) : Exit Sub
                 End Select
                 DWert1 = idx
                 If ParamAusDatei = 0 Then
@@ -402,7 +404,7 @@ Anzeigen:
         End If
 
         ' The SW branch overwrites ParaMin with numbers, so the marker is saved here and put back
-        ' after an accepted entry.
+        ' after the dialog, whether it took a value or not.
         Pm = ParaMin(NmrSollwert)
         If ParaMin(NmrSollwert) = "SW" Then
             ' SW can be changed only by the Fertigung user class.
@@ -425,8 +427,8 @@ Anzeigen:
 
         frmEingabe = New Komma2
         frmEingabe.ShowDialog()
+        ParaMin(NmrSollwert) = Pm
         If bolFlag = True Then
-            ParaMin(NmrSollwert) = Pm
 
             Pnr = ParaAdr(NmrSollwert)
             EADR = CInt("&H" & Pnr) - Val("&H" & AdrH) * 256
@@ -543,7 +545,7 @@ Pa:         sinSWmin = Val(ParaMin(NmrSollwert))
         ' For files whose name contains one of these identifiers, parameters 74 and 42 reset
         ' NmrSollwert to 0.
         If Not Datei.IndexOf("A70-020") = -1 Or Not Datei.IndexOf("A70-022") = -1 Or Not Datei.IndexOf("A70-028") = -1 Or Not Datei.IndexOf("A70-029") = -1 Then
-            If Pnr = "74" Or Pnr = "42" Then
+            If ParaAdr(NmrSollwert) = "74" Or ParaAdr(NmrSollwert) = "42" Then
                 NmrSollwert = 0
             End If
         End If

@@ -66,9 +66,9 @@ Partial Module Kennungen
         If CInt("&H" & B) = 0 Then
             lngWertMPI = 0
         Else
-            ' The product is Integer arithmetic and must stay within Integer range before the
+            ' The product is taken as Long, so two large words do not overflow before the
             ' division.
-            lngWertMPI = CInt((lngWAStrom * lngWert) / CInt("&H" & B))
+            lngWertMPI = CInt((CLng(lngWAStrom) * lngWert) / CInt("&H" & B))
         End If
 
 

@@ -44,7 +44,8 @@ Partial Public Class Programmnummer
 
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
         Dim frmErrechnen = New Form9
-        ' CInt throws if the text box is empty or not numeric.
+        ' Text that is empty or no number is not taken, and the dialog stays open.
+        If Not IsNumeric(TextBox1.Text) Then Exit Sub
         Soll = CInt(TextBox1.Text)
         bolFlag = False
         ' Types 001 to 003 accept only 1 to 3; if the check fails, no telegram is sent and
@@ -121,6 +122,7 @@ Partial Public Class Programmnummer
                 bolFlag = True
             End If
         End If
+        frmErrechnen.Dispose()
         ' This runs even when validation failed and nothing was sent, so callers must check
         ' bolFlag rather than the dialog result.
         DialogResult = System.Windows.Forms.DialogResult.OK ' wegen problemen beim showdialog übernahme des funktionswertes der newform in OK

@@ -579,6 +579,7 @@ Module Texte_dv
             ' After the dialog, the outcome is read from DatenFehler and from the reply left in
             ' TelWert.
             DateiSenenden.ShowDialog()
+            DateiSenenden.Dispose()
             ' A reply code of &HF0 or above in TelWert(3) counts as failure even when DatenFehler
             ' is 0. 244 and 245 get their own message and skip the read-back. Any other failure
             ' shows the time-out text and leaves.
@@ -618,6 +619,7 @@ Module Texte_dv
             TelWert(6) = DWert1
             TelWert(7) = Dwert2
             DateiSenenden.ShowDialog()
+            DateiSenenden.Dispose()
             If DatenFehler <> 0 Or TelWert(3) >= &HF0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 If DatenFehler = 244 Then 'DatenFehler = 244 bei falscher Betriebsart
                     MsgBox(strtexte(42), 48 + 0, "ParaWin")
@@ -676,6 +678,7 @@ Module Texte_dv
                 TelWert(6) = 4
             End If
             Datei.ShowDialog()
+            Datei.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 MsgBox(strtexte(41), 48 + 0, "ParaWin")
                 Exit Sub
@@ -697,6 +700,7 @@ Module Texte_dv
                 TelWert(6) = 4
             End If
             Datei.ShowDialog()
+            Datei.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 MsgBox(strtexte(41), 48 + 0, "ParaWin")
                 Exit Sub

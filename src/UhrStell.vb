@@ -55,13 +55,15 @@ Public Class UhrStell
             TelWert(5) = "&Hf8"
         End If
 
-        TelWert(6) = Date.Now.Second
-        TelWert(7) = Date.Now.Minute
-        TelWert(8) = Date.Now.Hour
-        TelWert(9) = Date.Now.Day
-        TelWert(10) = Date.Now.Month
+        ' One reading of the time for all fields.
+        Dim Jetzt As Date = Date.Now
+        TelWert(6) = Jetzt.Second
+        TelWert(7) = Jetzt.Minute
+        TelWert(8) = Jetzt.Hour
+        TelWert(9) = Jetzt.Day
+        TelWert(10) = Jetzt.Month
         ' Sent as a two-digit year, e.g. 2024 gives 24.
-        Dim i As Integer = Date.Now.Year - 2000
+        Dim i As Integer = Jetzt.Year - 2000
         TelWert(11) = i
 
         Task = "2"
@@ -260,6 +262,7 @@ Public Class UhrStell
                     If buffer(0) <> TelWert(0) Then 'Die Summe wurde abgelehnt, nicht wie gesendet
                         DatenFehler = 1
                         DatenVKEnde()
+                        Exit Sub
                     End If
                     NeuesZ = True
                     TelSenden()

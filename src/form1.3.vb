@@ -337,7 +337,7 @@ Partial Public Class Form1
         '
         'SaveFileDialog1
         '
-        Me.SaveFileDialog1.CheckFileExists = True
+        Me.SaveFileDialog1.CheckFileExists = False
         Me.SaveFileDialog1.RestoreDirectory = True
         Me.SaveFileDialog1.ShowHelp = True
         '

@@ -109,4 +109,33 @@ Public Class Abgleich91Tests
                         Schritte(Signal(&H200, &H40), Signal(&H200, &HC0), Nothing), Ja, Nein)
         Assert.Equal({"Neuen Abgleich übernehmen?", "Werkseinstellung?"}, Meldungen)
     End Sub
+
+    <Fact>
+    Public Sub OhneSchrittlisteEndetDerAbgleich()
+        MitGeraetVomTyp(Typ, Sub(F, Einheit)
+                                 Anmelden(F, Einheit)
+                                 IO.File.WriteAllText("K1KE091DEM-DE.KPA", IO.File.ReadAllText("K1KE091DEM-DE.KPA").Replace("SPWStart:", ""))
+                                 F.MenuItem29.PerformClick()
+                                 Assert.Equal(Kundensatz, Einheit.Holen(&H300, 8))
+                             End Sub, Eingabe("TextBox1", Customer), Ok, Ok, Ok)
+        Assert.Equal({"Error 04 K1KE091DEM", "Time Out bei Datentransfer"}, Meldungen)
+    End Sub
+
+    ''' <summary>The unit falls silent before the high reading: the calibration ends with the message.</summary>
+    <Fact>
+    Public Sub StummeEinheitBeendetDenAbgleich()
+        MitGeraetVomTyp(Typ, Sub(F, Einheit)
+                                 Anmelden(F, Einheit)
+                                 F.MenuItem29.PerformClick()
+                                 Assert.Equal(Kundensatz, Einheit.Holen(&H300, 8))
+                             End Sub, Eingabe("TextBox1", Customer),
+                        Sub(A) A.BeginInvoke(New MethodInvoker(
+                            Sub()
+                                Stand.Setzen(&H200, {&H33})
+                                Klick("OK")(A)
+                                Stand.Adressen.Clear()
+                                Klick("OK")(A)
+                            End Sub)), Ok)
+        Assert.Equal("Time Out bei Datentransfer" & vbCrLf & "Abbruch", Meldungen.Single())
+    End Sub
 End Class

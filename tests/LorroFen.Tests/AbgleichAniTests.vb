@@ -13,6 +13,8 @@ Public Class AbgleichAniTests
     ''' <summary>The channel's line in the list and Label1 after each step.</summary>
     Private Shared Zeile As String
     Private Shared Hinweise As New List(Of String)
+    ''' <summary>Set by a test: the unit falls silent before the calibration is written.</summary>
+    Private Shared Stumm As Boolean
 
     ''' <summary>
     ''' Ident Nummer, Parameter aus Gerät, then Abgleich: picks the channel, starts, and before
@@ -37,7 +39,10 @@ Public Class AbgleichAniTests
                 Next
                 Hinweise.Add(Hinweis.Text)
                 ' Posted, so that the answers go on while ZumKani's message box is open.
-                A.BeginInvoke(New MethodInvoker(Sub() Klick("Button1")(A)))
+                A.BeginInvoke(New MethodInvoker(Sub()
+                                                    If Stumm Then Stand.Adressen.Clear()
+                                                    Klick("Button1")(A)
+                                                End Sub))
             End Sub
         MitGeraetVomTyp("KANI16DEMO",
                         Sub(F, Einheit)
@@ -83,5 +88,29 @@ Public Class AbgleichAniTests
                             Assert.True(Ident)
                             Assert.False(F.MenuItem29.Visible)
                         End Sub, Eingabe("TextBox1", "4171"))
+    End Sub
+
+    <Fact>
+    Public Sub StummeEinheitBeimSchreibenWirdGemeldet()
+        Stumm = True
+        Try
+            Pt100Abgleich({1000, 900, 3000},
+                          Sub(Einheit) Assert.Equal(New Byte() {&HF, 0, &H1E, 0, 1, &H80, 0, 0}, Einheit.Holen(Tabelle, 8)), Ok)
+        Finally
+            Stumm = False
+        End Try
+        Assert.Equal("Time Out bei Datentransfer" & vbCrLf & "Abbruch", Meldungen.Single())
+    End Sub
+
+    ''' <summary>A channel whose function byte is unset (255) is listed without a function text.</summary>
+    <Fact>
+    Public Sub UnbelegterKanalOhneFunktionstext()
+        MitGeraetVomTyp("KANI16DEMO",
+                        Sub(F, Einheit)
+                            Einheit.Setzen(&H120, {255})
+                            F.MenuItem7.PerformClick()
+                            WartenBis(Function() F.ParameterFenster.Visible)
+                            Assert.Contains(Zeilen(F.ParameterFenster), Function(Z) Z.EndsWith(" K01 Fuehler: "))
+                        End Sub)
     End Sub
 End Class

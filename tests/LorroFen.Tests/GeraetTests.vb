@@ -191,4 +191,17 @@ Public Class GeraetTests
                       Assert.DoesNotContain("  231.2 Spannung L1-N [V]", Zeilen(F.IstwertFenster))
                   End Sub)
     End Sub
+
+    ''' <summary>A window address of two hex digits in the description.</summary>
+    <Fact>
+    Public Sub IstwerteMitZweistelligerAdresse()
+        MitGeraet(Sub(F, Einheit)
+                      IO.File.WriteAllText("KSY041DEMO-DE.KPA", IO.File.ReadAllText("KSY041DEMO-DE.KPA").Replace("Sonstige Werte*0240,8", "Sonstige Werte*40,8"))
+                      Holen(F)
+                      F.MenuItem25.PerformClick()
+                      WartenBis(Function() Zeilen(F.IstwertFenster).Any(Function(Z) Z.Contains("Sensorspannung [V]")))
+                      Assert.True(F.IstwertFenster.Visible)
+                      Assert.Contains("Sensorspannung [V]", String.Join(vbLf, Zeilen(F.IstwertFenster)))
+                  End Sub)
+    End Sub
 End Class

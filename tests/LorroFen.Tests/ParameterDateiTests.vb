@@ -88,6 +88,7 @@ Public Class ParameterDateiTests
         Assert.Contains("      Demo-Fusszeile 1", Zeilen)
     End Sub
 
+    ''' <summary>Then again without the PrintStart: section: the lines of the first list are not printed again.</summary>
     <Fact>
     Public Sub AnschlussInDatei()
         Arbeitsordner.Neu()
@@ -95,12 +96,17 @@ Public Class ParameterDateiTests
                        Dim F As Form1 = Arbeitsordner.Starten()
                        Oeffnen(F)
                        F.MenuItem42.PerformClick()
-                   End Sub, Ok, Datei("DEMO.SY0"), Eingabe("TextBox1", "Pumpwerk"), Datei("Sollwerte/Pumpwerk.ANS"))
+                       IO.File.WriteAllText("KSY041DEMO-DE.KPA", IO.File.ReadAllText("KSY041DEMO-DE.KPA").Replace("PrintStart:", ""))
+                       F.MenuItem42.PerformClick()
+                   End Sub, Ok, Datei("DEMO.SY0"), Eingabe("TextBox1", "Pumpwerk"), Datei("Sollwerte/Pumpwerk.ANS"),
+                   Eingabe("TextBox1", "Leer"), Datei("Sollwerte/Leer.ANS"), Ok)
         Dim Text = IO.File.ReadAllText("Sollwerte/Pumpwerk.ANS")
         Assert.Contains("Projekt: Pumpwerk", Text)
         Assert.Contains("X1.1       Versorgung +24 V DC", Text)
         Assert.Contains("Sammelstoerung", Text)
         Assert.Contains("Demo-Fusszeile 2", Text)
+        Assert.StartsWith("Label 'PrintStart:' missing", Meldungen.Single())
+        Assert.DoesNotContain("X1.1", IO.File.ReadAllText("Sollwerte/Leer.ANS"))
     End Sub
 
     <Fact>

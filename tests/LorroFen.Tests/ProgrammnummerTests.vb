@@ -44,7 +44,15 @@ Public Class ProgrammnummerTests
                                  Assert.False(F.ParameterFenster.Visible)
                                  Assert.False(ParamAusGerät)
                                  Assert.False(F.MenuItem34.Visible)
-                             End Sub, Eingabe("TextBox1", "FERTIGUNG"), Nummer("3", Gezeigt, True))
+                             End Sub, Eingabe("TextBox1", "FERTIGUNG"),
+                             Sub(P)
+                                 Dim Feld As TextBox = Element(Of TextBox)(P, "TextBox1")
+                                 Dim Alt As String = Feld.Text
+                                 Eingabe("TextBox1", "", "OK")(P)
+                                 Assert.True(P.Visible)
+                                 Feld.Text = Alt
+                                 Nummer("3", Gezeigt, True)(P)
+                             End Sub)
         Assert.Equal({"2", "Mit Zusatzfunktionen", "True"}, Gezeigt)
         Assert.Equal(New String() {"Startbild", "Passwort", "Programmnummer"}, Dialoge)
     End Sub
@@ -97,11 +105,13 @@ Public Class ProgrammnummerTests
     Public Sub SlaveAdresseAusserhalbBleibt()
         MitGeraetVomTyp(Typ, Sub(F, Einheit)
                                  F.MenuItem16.PerformClick()
-                                 F.MenuItem33.PerformClick()
-                                 F.TextBox1.Text = "100"
-                                 F.MenuItem33.PerformClick()
-                                 Assert.False(F.TextBox1.Visible)
-                                 Assert.Equal("Slave Adress AE", F.MenuItem33.Text)
+                                 For Each Eingabetext In {"100", "XY"}
+                                     F.MenuItem33.PerformClick()
+                                     F.TextBox1.Text = Eingabetext
+                                     F.MenuItem33.PerformClick()
+                                     Assert.False(F.TextBox1.Visible)
+                                     Assert.Equal("Slave Adress AE", F.MenuItem33.Text)
+                                 Next
                                  Assert.Equal(&HAE, CInt(SlaveAdress))
                              End Sub, Eingabe("TextBox1", "WERK04"))
     End Sub

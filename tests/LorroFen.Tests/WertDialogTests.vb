@@ -82,4 +82,26 @@ Public Class WertDialogTests
                  End Sub, Eingabe("NumericUpDown1", "1230"), Datei("Sollwerte/NEU.SY0"))
         Assert.Equal(123, IO.File.ReadAllBytes("Sollwerte/NEU.SY0")(&H12))
     End Sub
+
+    ''' <summary>
+    ''' Limits given by a code in the description: after a cancelled dialog the code still holds,
+    ''' with its user check and rounding; a negative 0D value shows with its sign.
+    ''' </summary>
+    <Theory>
+    <InlineData("*08;04;45.00;65.00;", "*08;04;SW;0;", "FERTIGUNG", "P04-Nennfrequenz", "55", "  50.00")>
+    <InlineData("*10;09;1;10;", "*10;08;GA;F0;", "MEISTER", "P08-Startversuche", "FA", "     F0")>
+    <InlineData("*14;0D;0.00;3.00;", "*14;0D;-3.00;3.00;", "MEISTER", "P11-Verstaerkung", "-1", "  -1.00")>
+    Public Sub GrenzenAusDerBeschreibung(ByVal Alt As String, ByVal Neu As String, ByVal Kennung As String, ByVal Parameter As String, ByVal Wert As String, ByVal Anzeige As String)
+        Arbeitsordner.Neu()
+        IO.File.WriteAllText("KSY041DEMO-DE.KPA", IO.File.ReadAllText("KSY041DEMO-DE.KPA").Replace(Alt, Neu))
+        Ausfuehren(Sub()
+                       Dim F As Form1 = Arbeitsordner.Starten()
+                       F.MenuItem3.PerformClick()
+                       F.MenuItem16.PerformClick()
+                       Aendern(F, Parameter)
+                       Waehlen(F.ParameterFenster, "P01-Kundenkennung")
+                       Aendern(F, Parameter)
+                       Assert.Contains(Anzeige & " " & Parameter, Zeilen(F.ParameterFenster))
+                   End Sub, Ok, Datei("DEMO.SY0"), Eingabe("TextBox1", Kennung), Abbrechen, Eingabe("NumericUpDown1", Wert))
+    End Sub
 End Class
