@@ -275,14 +275,18 @@ Partial Public Class Form1
         F0.Title = strtexte(51)
         F0.ShowDialog()
         If F0.FileName <> "" And System.IO.File.Exists(F0.FileName) = False Then
-            fs = New System.IO.FileStream(F0.FileName, IO.FileMode.CreateNew)
-            'Erstellt die Datei
-            Daten1 = New System.IO.BinaryWriter(fs)
-            For i = 0 To Wort32
-                Daten1.Write(bytSollwert(i))
-            Next i
-            Daten1.Close()
-            fs.Close()
+            Try
+                fs = New System.IO.FileStream(F0.FileName, IO.FileMode.CreateNew)
+                'Erstellt die Datei
+                Daten1 = New System.IO.BinaryWriter(fs)
+                For i = 0 To Wort32
+                    Daten1.Write(bytSollwert(i))
+                Next i
+                Daten1.Close()
+                fs.Close()
+            Catch exp As Exception
+                MsgBox(exp.Message, MsgBoxStyle.Exclamation, "ParaWin")
+            End Try
         ElseIf F0.FileName <> "" Then
             Try
 

@@ -88,6 +88,20 @@ Public Class ParameterDateiTests
         Assert.Contains("      Demo-Fusszeile 1", Zeilen)
     End Sub
 
+    ''' <summary>The parameter list and the setpoints, each into a folder that is not there.</summary>
+    <Fact>
+    Public Sub DateiOhneOrdnerSagtEs()
+        Arbeitsordner.Neu()
+        Ausfuehren(Sub()
+                       Dim F As Form1 = Arbeitsordner.Starten()
+                       Oeffnen(F)
+                       F.MenuItem40.PerformClick()
+                       F.MenuItem13.PerformClick()
+                   End Sub, Ok, Datei("DEMO.SY0"), Eingabe("TextBox1", "Pumpwerk"), Datei("Sollwerte/Fehlt/Pumpwerk.PAR"), Ok,
+                   Datei("Sollwerte/Fehlt/NEU.SY0"), Ok)
+        Assert.Equal(2, Meldungen.Where(Function(M) M.Contains("Fehlt")).Count())
+    End Sub
+
     ''' <summary>Then again without the PrintStart: section: the lines of the first list are not printed again.</summary>
     <Fact>
     Public Sub AnschlussInDatei()
