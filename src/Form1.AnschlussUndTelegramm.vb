@@ -1,7 +1,4 @@
-Imports System.Drawing.Printing
-
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Public Sub SollwerteSenden()
         Status.Visible = True

@@ -1,10 +1,4 @@
-Imports System.Threading
-Imports System.IO.Ports
-Imports System.ComponentModel
-
-
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
 #Region " Vom Windows Form Designer generierter Code "
 

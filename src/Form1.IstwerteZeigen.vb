@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Partial Public Class Form1
-	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
 	''' Rebuilds the actual-value list only when a new telegram has arrived. IntDatenholen is off

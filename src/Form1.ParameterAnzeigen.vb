@@ -1,10 +1,6 @@
 Option Strict Off
 Option Explicit On 
-Imports VB = Microsoft.VisualBasic
 Partial Public Class Form1
-	Inherits System.Windows.Forms.Form
-#Region "Vom Designer verwaltete Elemente "
-#End Region
 
 	Private Sub SollwerteUmladen()
 		Dim SwNr As Integer

@@ -1,13 +1,4 @@
-Imports System.IO.File
-Imports System.Net.Sockets
-Imports System
-Imports Microsoft.Win32
-Imports System.Runtime.InteropServices
-Imports System.Threading.Thread
-Imports System.String
-
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Sub Entry()
         Dim TextCode As String

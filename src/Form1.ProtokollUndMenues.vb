@@ -1,19 +1,5 @@
-Imports System
-Imports System.Drawing.Printing
-Imports System.Drawing
-Imports System.Drawing.Text
-Imports System.ComponentModel
-Imports System.Windows.Forms
-Imports System.Threading
-Imports MSCOMMLib
-Imports Microsoft.VisualBasic.DateAndTime
-
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
-#Region " Vom Windows Form Designer generierter Code "
-
-#End Region
     ''' <summary>
     ''' Same dispatch as DatenVKEnde but without checking the reply, and IstWerteGeholt is set False
     ''' before IstwerteZeigen.

@@ -1,7 +1,3 @@
-Imports System.Threading
-Imports Microsoft.Win32
-
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,3 @@
-Imports System.Math
-
 Partial Module Kennungen
 
 	Public Sub Werteingeben0D(ByVal a As Integer)

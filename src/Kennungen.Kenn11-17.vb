@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Partial Module Kennungen
     ''' <summary>
     ''' Bit switch for bit 1 (mask 2) of the parameter byte. Answer "0" sets the bit and answer "1"

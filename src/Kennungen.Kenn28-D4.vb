@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports System.Drawing.Printing
 Partial Module Kennungen
 
 #Region "Wert anzeigen"
