@@ -519,7 +519,7 @@ Okay:
                     s1 = t1
                     i = s1.Length
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     ADadr(x) = Datei
@@ -528,7 +528,7 @@ Okay:
                     s1 = t1
                     i = s1.Length
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     ADbyte(x) = Datei
@@ -536,7 +536,7 @@ Okay:
                     s1 = t1
                     i = s1.Length
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     ADee(x) = Datei
@@ -546,7 +546,7 @@ Okay:
                     i = s1.Length
 
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     Adrlow(x) = Datei
@@ -556,7 +556,7 @@ Okay:
                     i = s1.Length
 
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     AdrDiff(x) = Datei
@@ -566,7 +566,7 @@ Okay:
                     i = s1.Length
 
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     ADmin(x) = Datei
@@ -576,7 +576,7 @@ Okay:
                     i = s1.Length
 
                     pos = s1.IndexOf(";")
-                    If pos < 1 Then GoTo Einserrror
+                    If pos < 1 Then GoTo ErrorBack3
                     Datei = s1.Remove(pos, i - pos)
 
                     ADmax(x) = Datei
@@ -598,7 +598,7 @@ Weiter:
                 FileClose(1)
                 GoTo ENDE
 
-Einserrror:
+ErrorBack3:
 9997:           MsgBox("Error K4, ; missing in " & strIstwertText(I1) & vbCrLf & sKapFile, MsgBoxStyle.Exclamation, "ParaWin")
                 FileClose(1)
 

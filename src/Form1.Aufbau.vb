@@ -69,7 +69,7 @@ Partial Public Class Form1
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         Me.ParaWahl = New System.Windows.Forms.ListBox()
         Me.ClickTimer = New System.Windows.Forms.Timer(Me.components)
-        Me.Aulösung = New System.Windows.Forms.Timer(Me.components)
+        Me.Auflösung = New System.Windows.Forms.Timer(Me.components)
         Me.SaveParListe = New System.Windows.Forms.SaveFileDialog()
         Me.AxSCom2 = New AxSCOMLib.AxSCom()
         CType(Me.AxSCom2, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -462,10 +462,10 @@ Partial Public Class Form1
         '
         Me.ClickTimer.Interval = 250
         '
-        'Aulösung
+        'Auflösung
         '
-        Me.Aulösung.Enabled = True
-        Me.Aulösung.Interval = 50
+        Me.Auflösung.Enabled = True
+        Me.Auflösung.Interval = 50
         '
         'SaveParListe
         '

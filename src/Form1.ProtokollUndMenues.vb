@@ -389,7 +389,7 @@ Partial Public Class Form1
         Form.ShowDialog()
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloPar.Click
+    Private Sub CloPar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloPar.Click
         ' With Auswahl set, the click clears it and shows the parameters again. Otherwise the
         ' parameter view is closed.
         If Auswahl Then 'Erneutes Klicken kommt einer Programmunterbrechung gleich

@@ -224,12 +224,12 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Aulösung_Tick(ByVal sender As System.Object, _
-        ByVal e As System.EventArgs) Handles Aulösung.Tick
+    Private Sub Auflösung_Tick(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles Auflösung.Tick
 
         ' The timer is paused while layout and redraw run and restarted afterwards. Its interval
         ' therefore counts from the end of the redraw.
-        Aulösung.Enabled = False
+        Auflösung.Enabled = False
 
         X = Me.Width
         Y = Me.Height
@@ -240,7 +240,7 @@ Partial Public Class Form1
             Call ParameterAnzeigen()
         End If
 
-        Aulösung.Enabled = True
+        Auflösung.Enabled = True
 
 
     End Sub

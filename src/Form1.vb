@@ -94,7 +94,7 @@ Partial Public Class Form1
     Friend WithEvents MenuItem24 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem38 As System.Windows.Forms.MenuItem
-    Friend WithEvents Aulösung As System.Windows.Forms.Timer
+    Friend WithEvents Auflösung As System.Windows.Forms.Timer
     Friend WithEvents MenuItem22 As System.Windows.Forms.MenuItem
     Friend WithEvents ClickTimer As System.Windows.Forms.Timer
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem

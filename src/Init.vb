@@ -202,7 +202,7 @@ Module Init
 				If Hex30Geholt = False Then Call Hex30Kennung()
 				If Hex30Geholt = False Then MsgBox(strtexte(52), 48, "ParaWin") : GoTo Ende2
 				' For .STW the name gets a "/A70-" prefix, while other types use a backslash.
-				Datei = Konpfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
+				Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
 			ElseIf Dateityp.IndexOf(".KMU") <> -1 Then
 				K = CInt(ParaBytes / 256)
 				K = K * 256
@@ -218,7 +218,7 @@ Module Init
 				strProgrammtype = "KMU       "
 				' The type is padded to ten characters, so the spaces are part of the file
 				' name.
-				Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile
+				Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile
 			Else
 				' The 32 identification bytes start at ParaBytes rounded to a multiple of 256.
 				' CInt rounds to nearest with halves to even, so 700 gives 768 and 640 gives
@@ -232,7 +232,7 @@ Module Init
 				ParamToUnit = False
 				If Hex30Geholt = False Then Call Hex30Kennung()
 				If Hex30Geholt = False Then MsgBox(strtexte(52), 48, "ParaWin") : GoTo Ende2
-				Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile
+				Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile
 
 			End If
 		End If
@@ -240,9 +240,9 @@ Module Init
 		' Only the path is built here, so type and DateiKennung must already be set.
 		If ParamAusGerät = True Then
 			If Dateityp.IndexOf(".STW") <> -1 Then
-				Datei = Konpfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
+				Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
 			Else
-				Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
+				Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
 			End If
 		End If
 2:
@@ -363,10 +363,10 @@ Ende2:
 	Public Sub UnitType()
 		Dateityp = Dateityp.ToUpper()
 		If Dateityp.IndexOf(".STW") <> -1 Then
-			Datei = Konpfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA"
+			Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA"
 		Else
 			If Dateityp.IndexOf(".KMU") <> -1 Then strProgrammtype = "KMU       " : KMU = True
-			Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA"
+			Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA"
 		End If
 		KapFile = Datei
 		MerkmaleHolen(Datei)
@@ -755,7 +755,7 @@ Ende:
 	Public Sub IstAnaDatei(ByVal A As String)
 		'Aktuelle Werte holen, Referenzdatei bestimmen
 		Dim Datei As String
-		If Dateityp.IndexOf(".STW") <> -1 Then Datei = Konpfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" Else Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA"
+		If Dateityp.IndexOf(".STW") <> -1 Then Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" Else Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA"
 		KapFile = Datei
 		Call MerkmaleHolen(Datei)
 		' MerkmaleHolen does not set DatenFehler, so a non-zero value left from an earlier
@@ -980,7 +980,7 @@ Ende:
 	''' </summary>
 	Public Sub RelFunkHolen()
 		Dim Datei As String
-		If Dateityp.IndexOf(".STW") <> -1 Then Datei = Konpfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" Else Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA"
+		If Dateityp.IndexOf(".STW") <> -1 Then Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" Else Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA"
 		Try
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch
@@ -1024,7 +1024,7 @@ Ende:
 	Public Sub AnaFunkHolen()
 		Dim Datei As String
 		' Unlike RelFunkHolen, this path never gets the "/A70-" prefix.
-		Datei = Konpfad + "\" + strProgrammtype + DateiKennung + ".KPA"
+		Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA"
 		Try
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch

@@ -9,7 +9,7 @@ Partial Module Kennungen
         Dim bolF As Byte
         Dim B1, B2, B3 As Byte
 
-        Fein = StrParameterText(NmrSollwert)
+        Fein = strParameterText(NmrSollwert)
         Punkt = Fein.IndexOf("-")
         ' IndexOf gives -1 when there is no dash, so the whole text becomes the title. A dash at
         ' position 0 leaves TitelText unchanged.
@@ -156,7 +156,7 @@ Partial Module Kennungen
         Dim Fein As String
 
 
-        Fein = StrParameterText(NmrSollwert)
+        Fein = strParameterText(NmrSollwert)
         Punkt = Fein.IndexOf("-")
         If Not Punkt = 0 Then
             Fein = Fein.Remove(0, Punkt + 1)
@@ -245,7 +245,7 @@ Partial Module Kennungen
         If Not (Dateityp.IndexOf(".1KE") = -1) Or Not (Dateityp.IndexOf(".2KE") = -1) Then
             Freq = bytSollwert(CInt("&H76")) * 256 + bytSollwert(CInt("&H77"))
         End If
-        Halb = StrParameterText(NmrSollwert)
+        Halb = strParameterText(NmrSollwert)
         Punkt = Halb.IndexOf("-")
         If Not Punkt = 0 Then
             Halb = Halb.Remove(0, Punkt + 1)
@@ -351,7 +351,7 @@ Partial Module Kennungen
         Dim form As Form5
         Dim Fein As String
 
-        Fein = StrParameterText(NmrSollwert)
+        Fein = strParameterText(NmrSollwert)
         Punkt = Fein.IndexOf("-")
         If Not Punkt = 0 Then
             Fein = Fein.Remove(0, Punkt + 1)
@@ -403,7 +403,7 @@ Partial Module Kennungen
         Dim form As Form11
         Dim Fein As String
 
-        Fein = StrParameterText(NmrSollwert)
+        Fein = strParameterText(NmrSollwert)
         WertAnzeigenDE(ParaAdr(NmrSollwert), "")
         TitelText = Fein
         form = New Form11
@@ -485,7 +485,7 @@ Partial Module Kennungen
         Dim form As Form5
         Dim Fein As String
 
-        Fein = StrParameterText(NmrSollwert)
+        Fein = strParameterText(NmrSollwert)
         Punkt = Fein.IndexOf("-")
         If Not Punkt = 0 Then
             Fein = Fein.Remove(0, Punkt + 1)

@@ -2,7 +2,7 @@ Partial Public Class SpracheWahl
 
     Public SpracheAlt As String
 
-    Private Sub Spache_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SpracheWahl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         bolFlag = False
         Button1.Text = strtexte(63)
         SpracheAlt = Sprache

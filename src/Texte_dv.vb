@@ -545,7 +545,7 @@ Module Texte_dv
             MsgBox(strtexte(45), 48 + 0, "ParaWin")
             Exit Sub
         End If
-        Dim DateiSenenden As New Form9
+        Dim DateiSenden As New Form9
         ' Splits the address into two bytes, e.g. "012F" = 303 gives HighA 1 and LowA 47. A source
         ' that is not hex throws InvalidCastException, which is not caught here.
         EADR = CInt("&H" & source)
@@ -578,8 +578,8 @@ Module Texte_dv
             TelWert(6) = DWert1
             ' After the dialog, the outcome is read from DatenFehler and from the reply left in
             ' TelWert.
-            DateiSenenden.ShowDialog()
-            DateiSenenden.Dispose()
+            DateiSenden.ShowDialog()
+            DateiSenden.Dispose()
             ' A reply code of &HF0 or above in TelWert(3) counts as failure even when DatenFehler
             ' is 0. 244 and 245 get their own message and skip the read-back. Any other failure
             ' shows the time-out text and leaves.
@@ -618,8 +618,8 @@ Module Texte_dv
             TelWert(5) = LowA
             TelWert(6) = DWert1
             TelWert(7) = Dwert2
-            DateiSenenden.ShowDialog()
-            DateiSenenden.Dispose()
+            DateiSenden.ShowDialog()
+            DateiSenden.Dispose()
             If DatenFehler <> 0 Or TelWert(3) >= &HF0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 If DatenFehler = 244 Then 'DatenFehler = 244 bei falscher Betriebsart
                     MsgBox(strtexte(42), 48 + 0, "ParaWin")

@@ -9,7 +9,7 @@ Public Class UhrStell
         InitializeComponent()
     End Sub
 
-    Private Sub Form6_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub UhrStell_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Windows konformen COM Port aufmachen
         btnCancel.Text = strtexte(63)
         btnStellen.Text = strtexte(157)
