@@ -410,12 +410,12 @@ ErrorBack3:
         frmStatus.ShowDialog()
     End Sub
     Public Sub PhaseLaden()
-        Dim i As Integer
-        Dim y As Integer
-        Dim z As Integer
-        Dim t As Integer
-        Dim u As Integer
-        Dim v As Integer
+        Dim d1 As Integer
+        Dim d2 As Integer
+        Dim d3 As Integer
+        Dim d4 As Integer
+        Dim d5 As Integer
+        Dim d6 As Integer
 
         ' Here the "l" byte is taken as the high byte. The split below stores the high byte in the
         ' "h" variables, so the names swap meaning after this sub.
@@ -434,26 +434,26 @@ ErrorBack3:
         If P5 > Pmax Then Pmax = P5
         If P6 > Pmax Then Pmax = P6
         ' Every channel is shifted up to the largest one. The largest gets 0, and no result is
-        ' negative. For example, P1 = 300 and P2 = 250 as the maximum pair give y = 0 and z = 50.
-        y = Pmax - P1
-        z = Pmax - P2
-        t = Pmax - P3
-        i = Pmax - P4
-        u = Pmax - P5
-        v = Pmax - P6
+        ' negative. For example, P1 = 300 and P2 = 250 as the maximum pair give d1 = 0 and d2 = 50.
+        d1 = Pmax - P1
+        d2 = Pmax - P2
+        d3 = Pmax - P3
+        d4 = Pmax - P4
+        d5 = Pmax - P5
+        d6 = Pmax - P6
 
-        PU1h = y \ 256
-        PU1l = y - (PU1h * 256)
-        PU2h = z \ 256
-        PU2l = z - (PU2h * 256)
-        PU3h = t \ 256
-        PU3l = t - (PU3h * 256)
-        PI1h = i \ 256
-        PI1l = i - (PI1h * 256)
-        PI2h = u \ 256
-        PI2l = u - (PI2h * 256)
-        PI3h = v \ 256
-        PI3l = v - (PI3h * 256)
+        PU1h = d1 \ 256
+        PU1l = d1 - (PU1h * 256)
+        PU2h = d2 \ 256
+        PU2l = d2 - (PU2h * 256)
+        PU3h = d3 \ 256
+        PU3l = d3 - (PU3h * 256)
+        PI1h = d4 \ 256
+        PI1l = d4 - (PI1h * 256)
+        PI2h = d5 \ 256
+        PI2l = d5 - (PI2h * 256)
+        PI3h = d6 \ 256
+        PI3l = d6 - (PI3h * 256)
 
         ' ADee holds hex digits without a prefix. TelWert(2) = 18 makes SkalzumGerät send all six
         ' channels as high/low pairs from TelWert(6) on.

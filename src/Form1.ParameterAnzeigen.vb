@@ -128,7 +128,7 @@ Nochmal:
 	End Sub
 	Private Sub ParameterAufbereiten()
 		Dim wert As String
-		Dim UnniFehler As Integer
+		Dim RelNr As Integer
 		strSollIst = ""
 		Länge()
 
@@ -226,10 +226,10 @@ Nochmal:
                 ' Drops the first character and lets Val read the leading digits as the RelDruck
                 ' index. Text with no leading digits gives index 0.
                 wert = wert.Remove(0, 1)
-                UnniFehler = Val(wert)
-                RelDruck(UnniFehler) = strParameterText(NmrSollwert) & strSollIst
+                RelNr = Val(wert)
+                RelDruck(RelNr) = strParameterText(NmrSollwert) & strSollIst
                 ' Keeps the stored text without its first six characters.
-                RelDruck(UnniFehler) = RelDruck(UnniFehler).Remove(0, 6)
+                RelDruck(RelNr) = RelDruck(RelNr).Remove(0, 6)
 
                 Exit Sub
             Case "DF" : WertAnzeigenDF(ParaAdr(NmrSollwert), "")

@@ -40,7 +40,7 @@ Partial Module Kennungen
         ' clear, matching the list order.
         WertAnzeigen11(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         ' Nothing is written unless bolFlag is True after the dialog closes.
         If Init.bolFlag = True Then
@@ -49,10 +49,10 @@ Partial Module Kennungen
             ' The hex address becomes an index into bytSollwert, relative to the page base AdrH *
             ' 256. For example, ParaAdr "1A3" with AdrH "1" gives 0x1A3 - 0x100 = 419 - 256 = 163.
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
+            AntwortZ = Init.RetListe
             ' RetListe is compared as a string, and any value other than "0" or "1" writes
             ' nothing.
-            Select Case AnwortZ
+            Select Case AntwortZ
                 Case "0"
                     ' This is a read-modify-write on the stored byte, so the other seven bits
                     ' survive. For example, 88 (0x58) Or 2 = 90 (0x5A).
@@ -140,14 +140,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen12(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 4
                     Init.DWert1 = Init.sinNeuesSoll
@@ -221,14 +221,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen13(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 8
                     Init.DWert1 = Init.sinNeuesSoll
@@ -302,14 +302,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen14(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 16
                     Init.DWert1 = Init.sinNeuesSoll
@@ -383,14 +383,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen15(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 32
                     Init.DWert1 = Init.sinNeuesSoll
@@ -464,14 +464,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen16(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 64
                     Init.DWert1 = Init.sinNeuesSoll
@@ -546,14 +546,14 @@ Partial Module Kennungen
         Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
         WertAnzeigen17(Init.ParaAdr(Init.NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
-        Dim AnwortZ As String
+        Dim AntwortZ As String
         sollfenster.ShowDialog()
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
-            AnwortZ = Init.RetListe
-            Select Case AnwortZ
+            AntwortZ = Init.RetListe
+            Select Case AntwortZ
                 Case "0"
                     Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 128
                     Init.DWert1 = Init.sinNeuesSoll

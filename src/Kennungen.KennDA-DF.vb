@@ -2,11 +2,11 @@ Partial Module Kennungen
 
     Public Sub WertEingebenDA(ByVal A As Integer)
         Dim Punkt As Integer
-        Dim Dalwis As String
+        Dim strAdr As String
         Dim probe As Byte
         Dim form As Form8
         Dim Fein As String
-        Dim bolF As Byte
+        Dim MaskeInv As Byte
         Dim B1, B2, B3 As Byte
 
         Fein = strParameterText(NmrSollwert)
@@ -23,25 +23,25 @@ Partial Module Kennungen
         Else
             SWText = strtexte(125)
         End If
-        Dalwis = ParaAdr(NmrSollwert)
-        WertAnzeigenDA(Dalwis)
+        strAdr = ParaAdr(NmrSollwert)
+        WertAnzeigenDA(strAdr)
         form = New Form8
         form.ShowDialog()
         If bolFlag = True Then
-            Dalwis = ParaAdr(NmrSollwert)
+            strAdr = ParaAdr(NmrSollwert)
             ' The low byte of the "01xx" address selects one bit, and the same bit is edited in
             ' all three bytes 0x69, 0x6A and 0x6B.
-            If Dalwis = "0101" Then probe = 1
-            If Dalwis = "0102" Then probe = 2
-            If Dalwis = "0104" Then probe = 4
-            If Dalwis = "0108" Then probe = 8
-            If Dalwis = "0110" Then probe = 16
-            If Dalwis = "0120" Then probe = 32
-            If Dalwis = "0140" Then probe = 64
-            If Dalwis = "0180" Then probe = 128
-            ' bolF is the same mask inverted, so And clears just that bit. For an address not in
+            If strAdr = "0101" Then probe = 1
+            If strAdr = "0102" Then probe = 2
+            If strAdr = "0104" Then probe = 4
+            If strAdr = "0108" Then probe = 8
+            If strAdr = "0110" Then probe = 16
+            If strAdr = "0120" Then probe = 32
+            If strAdr = "0140" Then probe = 64
+            If strAdr = "0180" Then probe = 128
+            ' MaskeInv is the same mask inverted, so And clears just that bit. For an address not in
             ' the list probe stays 0, and both Or and And then leave the byte unchanged.
-            bolF = Not probe
+            MaskeInv = Not probe
 
             ' All three bytes are read before any is changed, so each result starts from the value
             ' held before this edit.
@@ -60,7 +60,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H69")) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = B1 And bolF
+                    sinNeuesSoll = B1 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False Then
                         DatenSenden(1, "0169")
@@ -80,7 +80,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H6A")) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = B2 And bolF
+                    sinNeuesSoll = B2 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False And Not DatenFehler = 244 Then
                         DatenSenden(1, "016A")
@@ -98,7 +98,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H6B")) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = B3 And bolF
+                    sinNeuesSoll = B3 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False And Not DatenFehler = 244 Then
                         DatenSenden(1, "016B")
@@ -480,8 +480,8 @@ Partial Module Kennungen
     Public Sub WerteingebenDF(ByVal a As Integer)
         Dim F As String
         Dim Punkt As Integer
-        Dim BohrMin As Integer
-        Dim BohrMax As Integer
+        Dim SpgMin As Integer
+        Dim SpgMax As Integer
         Dim form As Form5
         Dim Fein As String
 
@@ -493,12 +493,12 @@ Partial Module Kennungen
         End If
 
         ' The limits are 1.08 and 2 times SpgFaktorG, so a factor of 100 gives 108 to 200.
-        BohrMin = SpgFaktorG * 1.08
-        BohrMax = SpgFaktorG * 2
-        SWText = strtexte(18) & Str(BohrMin) & " - " & Str(BohrMax) & strtexte(64)
+        SpgMin = SpgFaktorG * 1.08
+        SpgMax = SpgFaktorG * 2
+        SWText = strtexte(18) & Str(SpgMin) & " - " & Str(SpgMax) & strtexte(64)
 
-        sinSWmin = BohrMin
-        sinSWmax = BohrMax
+        sinSWmin = SpgMin
+        sinSWmax = SpgMax
 
         WertAnzeigenDF(ParaAdr(NmrSollwert), "")
         HexByte = False

@@ -7,15 +7,15 @@ Partial Module Kennungen
         Dim SWBits As Integer
         Dim Byteber, ByteberN, ByteberP As Integer
         Dim sinByteber As Single
-        Dim intSWMin As Integer
+        Dim intStrich As Integer
 
         'Hinweistext
         '--------------------
         strHinweis = strParameterText(NmrSollwert)
         ' Keeps the text after the first dash. With no dash, IndexOf returns -1 and Remove(0, 0)
         ' leaves the text unchanged.
-        intSWMin = strHinweis.IndexOf("-")
-        If intSWMin <> 0 Then strHinweis = strHinweis.Remove(0, intSWMin + 1)
+        intStrich = strHinweis.IndexOf("-")
+        If intStrich <> 0 Then strHinweis = strHinweis.Remove(0, intStrich + 1)
         TitelText = strHinweis
         '---------------------------------------------
         'Adresse holen
@@ -218,9 +218,9 @@ Partial Module Kennungen
         Dim str0, str2 As String
         Dim str4, str6 As String
         Dim strHinweis As String
-        Dim intSWMin As Integer
+        Dim intStrich As Integer
         Dim c As Byte
-        Dim Offset As Byte
+        Dim MaskeInv As Byte
         Dim strAdr0, strAdr2 As String
         Dim strAdr4, strAdr6 As String
         Dim strHex As String
@@ -228,9 +228,9 @@ Partial Module Kennungen
         '------------------------------------
         'Hinweistext
         strHinweis = strParameterText(NmrSollwert)
-        intSWMin = strHinweis.IndexOf("-")
-        If intSWMin <> 0 Then
-            strHinweis = strHinweis.Remove(0, intSWMin + 1)
+        intStrich = strHinweis.IndexOf("-")
+        If intStrich <> 0 Then
+            strHinweis = strHinweis.Remove(0, intStrich + 1)
             TitelText = strHinweis
         End If
         ' File names containing "A70-010" or "A70-025" get text 125 as the hint; all others get
@@ -262,10 +262,10 @@ Partial Module Kennungen
             If strHex = "0140" Then c = 64
             If strHex = "0180" Then c = 128
 
-            ' Offset is the mask that clears the chosen bit, e.g. c = 4 gives Not 4 = 251 (&HFB).
-            ' An address not in the list above leaves c at 0, so Offset is 255 and both Or and And
+            ' MaskeInv is the mask that clears the chosen bit, e.g. c = 4 gives Not 4 = 251 (&HFB).
+            ' An address not in the list above leaves c at 0, so MaskeInv is 255 and both Or and And
             ' leave every output byte unchanged.
-            Offset = Not c
+            MaskeInv = Not c
             'Ausgangsadressen suchen
             strAdr0 = "60"
             strAdr2 = "62"
@@ -299,7 +299,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H" & strAdr0)) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = AdrPA0 And Offset
+                    sinNeuesSoll = AdrPA0 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False Then
                         DatenSenden(1, str0)
@@ -320,7 +320,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H" & strAdr2)) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = AdrPA1 And Offset
+                    sinNeuesSoll = AdrPA1 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False And DatenFehler <> 244 Then
                         DatenSenden(1, str2)
@@ -338,7 +338,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H" & strAdr4)) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = AdrPA2 And Offset
+                    sinNeuesSoll = AdrPA2 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False And DatenFehler <> 244 Then
                         DatenSenden(1, str4)
@@ -356,7 +356,7 @@ Partial Module Kennungen
                         bytSollwert(Val("&H" & strAdr6)) = sinNeuesSoll
                     End If
                 Case 1
-                    sinNeuesSoll = AdrPA3 And Offset
+                    sinNeuesSoll = AdrPA3 And MaskeInv
                     DWert1 = sinNeuesSoll
                     If ParamAusDatei = False And DatenFehler <> 244 Then
                         DatenSenden(1, str6)
@@ -428,7 +428,7 @@ Partial Module Kennungen
         'Ados
         Dim Max As Integer
         Dim strHinweis As String
-        Dim intSWMin As Integer
+        Dim intStrich As Integer
 
         'Adressen holen
         If Dateityp.IndexOf(".STW") <> -1 Then
@@ -447,9 +447,9 @@ Partial Module Kennungen
 
         'Hinweistext
         strHinweis = strParameterText(NmrSollwert)
-        intSWMin = strHinweis.IndexOf("-")
-        If intSWMin <> 0 Then
-            strHinweis = strHinweis.Remove(0, intSWMin + 1)
+        intStrich = strHinweis.IndexOf("-")
+        If intStrich <> 0 Then
+            strHinweis = strHinweis.Remove(0, intStrich + 1)
             TitelText = strHinweis
         End If
 
@@ -554,14 +554,14 @@ Partial Module Kennungen
     Public Sub WertEingebenE4(ByVal A As Integer)
         'Ados
         Dim strHinweis As String
-        Dim intSWMin As Integer
+        Dim intStrich As Integer
 
 
         'Hinweistext
         strHinweis = strParameterText(NmrSollwert)
-        intSWMin = strHinweis.IndexOf("-")
-        If intSWMin <> 0 Then
-            strHinweis = strHinweis.Remove(0, intSWMin + 1)
+        intStrich = strHinweis.IndexOf("-")
+        If intStrich <> 0 Then
+            strHinweis = strHinweis.Remove(0, intStrich + 1)
             TitelText = strHinweis
         End If
 
@@ -620,7 +620,7 @@ Partial Module Kennungen
 
     Public Sub WertAnzeigenF0(ByVal B As String)
 
-        Dim MaxRotz, Max As Integer
+        Dim intWert, Max As Integer
         Max = bytSollwert(&H42) * 256 + bytSollwert(&H43)
         Dim Wert As Single
         ' Raw 49 maps to 0 and raw 245 (&HF5) maps to Max, the word at &H42/&H43, with a step of
@@ -629,9 +629,9 @@ Partial Module Kennungen
         Wert = Wert * Max / 196
 
 
-        MaxRotz = Wert
+        intWert = Wert
 
-        strSollIst = MaxRotz
+        strSollIst = intWert
         Länge()
 
     End Sub

@@ -651,9 +651,7 @@ Module Texte_dv
     ''' EADR must lie inside that page, or the index falls outside bytSollwert.
     ''' </summary>
     Public Sub Quittung(ByVal a As Integer)  ' Bestätigung, falls andere Parameter von einer erfolgten Änderung abhängen
-        ' This local Datei is a Form9 and hides the Datei string tested in BitAnhängigkeit and
-        ' SollAbhängigkeit.
-        Dim Datei As New Form9
+        Dim frmStatus As New Form9
         Dim xFehler As Integer
         Dim Adr As Integer
 
@@ -677,8 +675,8 @@ Module Texte_dv
             If KMU Then
                 TelWert(6) = 4
             End If
-            Datei.ShowDialog()
-            Datei.Dispose()
+            frmStatus.ShowDialog()
+            frmStatus.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 MsgBox(strtexte(41), 48 + 0, "ParaWin")
                 Exit Sub
@@ -699,8 +697,8 @@ Module Texte_dv
             If KMU Then
                 TelWert(6) = 4
             End If
-            Datei.ShowDialog()
-            Datei.Dispose()
+            frmStatus.ShowDialog()
+            frmStatus.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 MsgBox(strtexte(41), 48 + 0, "ParaWin")
                 Exit Sub
