@@ -280,7 +280,7 @@ Schritt5:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         ' bolFlag is False after a failed telegram or after ZumKani, so both end the dialog.
@@ -452,7 +452,7 @@ Schritt5:
         bw = cw - aw
         ' bw is the divisor below, so zero is refused. This variant also refuses a negative span.
         If bw <= 0 Then
-            MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+            MsgBox(strtexte(96) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
             bolFlag = False
             AStep = ""
             GoTo Fertig
@@ -520,7 +520,7 @@ Schritt9:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         If bolFlag = False Then Ende()
@@ -622,7 +622,7 @@ Schritt5:
         ' Only zero is refused here. A negative span still reaches ZumKani as Wert2 and is
         ' rejected there.
         If bw = 0 Then
-            MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+            MsgBox(strtexte(96) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
             bolFlag = False
             AStep = ""
             GoTo Fertig
@@ -684,7 +684,7 @@ Schritt9:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         If bolFlag = False Then Ende()
@@ -738,7 +738,7 @@ Schritt3:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         If bolFlag = False Then Ende()
@@ -842,7 +842,7 @@ Schritt5:
 
         ' Val turns empty or non-numeric text into 0, which passes this check and is stored as 16.
         If dw < 0 Or dw > 16 Then
-            MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+            MsgBox(strtexte(96) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
             bolFlag = False
             AStep = ""
             GoTo Fertig
@@ -873,7 +873,7 @@ Schritt6:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         If bolFlag = False Then Ende()
@@ -947,7 +947,7 @@ Schritt4:
         TextBox1.Visible = False
         Label2.Visible = False
         If dw < 0 Or dw > 16 Then
-            MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+            MsgBox(strtexte(96) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
             bolFlag = False
             AStep = ""
         End If
@@ -983,7 +983,7 @@ Schritt5:
         GoTo Fertig
 
 TelError:
-        MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         bolFlag = False
 Fertig:
         If bolFlag = False Then Ende()
@@ -1033,10 +1033,10 @@ Fertig:
         TelWert(13) = LowB
 
         TestTel.ShowDialog()
-        If DatenFehler <> 0 Then MsgBox(strtexte(41) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        If DatenFehler <> 0 Then MsgBox(strtexte(41) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
         GoTo Fertig
 Fehler:
-        MsgBox(strtexte(96) & vbCrLf & strtexte(63), 48 + 0 + 0, "ParaWin")
+        MsgBox(strtexte(96) & vbCrLf & strtexte(63), MsgBoxStyle.Exclamation, "ParaWin")
 Fertig:
         ' Always cleared, whether the words were sent or rejected, so the caller's Fertig check
         ' then runs Ende and the dialog closes.

@@ -165,7 +165,7 @@ Module AbgleichUP
                 ' Reading only starts if MerkmaleHolen has set bolFlag for this file.
                 FileOpen(1, strSPWFile, OpenMode.Input)
             Catch
-                MsgBox("Error A3 " & strProgrammtype, 48, "ParaWin")
+                MsgBox("Error A3 " & strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 
                 Exit Sub
             End Try
@@ -177,7 +177,7 @@ Module AbgleichUP
             ' If the marker sits on the last line, EOF is already true here, so that case also
             ' ends with Error 04.
             If EOF(1) = True Then
-                MsgBox("Error 04 " & strProgrammtype, 48, "ParaWin")
+                MsgBox("Error 04 " & strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 
                 FileClose(1)
                 Exit Sub
@@ -197,7 +197,7 @@ Module AbgleichUP
                     ' Each entry needs text before '*'. A line with no '*' or with '*' first,
                     ' including an empty line, ends the import.
                     If T < 1 Then
-                        MsgBox("Error 5SPWEnd:", 48, "ParaWin")
+                        MsgBox("Error 5SPWEnd:", MsgBoxStyle.Exclamation, "ParaWin")
                         FileClose(1)
                         Exit Sub
                     End If
@@ -205,7 +205,7 @@ Module AbgleichUP
                     f = strADCTest.Length
                     T = strADCTest.IndexOf("*")
                     If T < 1 Then
-                        MsgBox("Error K3, * in  " & strADCTest & " " & strSPWFile, 48, "ParaWin")
+                        MsgBox("Error K3, * in  " & strADCTest & " " & strSPWFile, MsgBoxStyle.Exclamation, "ParaWin")
                         FileClose(1)
                         Exit Sub
                     End If
@@ -300,7 +300,7 @@ Module AbgleichUP
 
             Exit Sub
 ErrorBack3:
-9997:       MsgBox("Error K4, ; missing in " & strIstwertText(i) & vbCrLf & strSPWFile, 48, "ParaWin") 'meldung für user
+9997:       MsgBox("Error K4, ; missing in " & strIstwertText(i) & vbCrLf & strSPWFile, MsgBoxStyle.Exclamation, "ParaWin") 'meldung für user
             FileClose(1)
 
             Exit Sub

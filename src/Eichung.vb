@@ -47,11 +47,11 @@ Module Eichung
     Private Function Fehler() As Boolean
         If DatenFehler = 0 And TelWert(3) < &HF0 Then Return False
         If DatenFehler = 244 Then
-            MsgBox(strtexte(42), 48, "ParaWin")
+            MsgBox(strtexte(42), MsgBoxStyle.Exclamation, "ParaWin")
         ElseIf DatenFehler = 245 Then
-            MsgBox(strtexte(129), 48, "ParaWin")
+            MsgBox(strtexte(129), MsgBoxStyle.Exclamation, "ParaWin")
         Else
-            MsgBox(strtexte(41), 48, "ParaWin")
+            MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin")
         End If
         Return True
     End Function

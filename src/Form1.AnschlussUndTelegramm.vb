@@ -548,7 +548,7 @@ Ende:
                 AxSCom2.PortOpen = False
                 Rücksprung()
 
-            Case 2 ' SD received RThreshold # of chars. 
+            Case MSCommLib.OnCommConstants.comEvReceive ' SD received RThreshold # of chars. 
                 If DVStep = 1 Then  'bisher die senden haben, es ist die SlaveAdresse
                     Dim bu As Byte
                     o = AxSCom2.Input

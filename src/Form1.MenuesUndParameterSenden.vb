@@ -130,32 +130,32 @@ Partial Public Class Form1
 
         ' sinSWmax marks the current factor with one bit per choice, e.g. 240 sets bit 4.
         sinSWmax = 0                       'anzuzeigende Sollwerte
-        If SpgFaktorN = 60 Then sinSWmax = sinSWmax Or 1
-        If SpgFaktorN = 138 Then sinSWmax = sinSWmax Or 2
-        If SpgFaktorN = 240 Then sinSWmax = sinSWmax Or 4
-        If SpgFaktorN = 80 Then sinSWmax = sinSWmax Or 8
-        If SpgFaktorN = 1 Then sinSWmax = sinSWmax Or 16
-        If SpgFaktorN = 250 Then sinSWmax = sinSWmax Or 32
-        If SpgFaktorN = 1 Then sinSWmax = sinSWmax Or 64
+        If SpgFaktorN = NFakt1 Then sinSWmax = sinSWmax Or 1
+        If SpgFaktorN = NFakt2 Then sinSWmax = sinSWmax Or 2
+        If SpgFaktorN = NFakt3 Then sinSWmax = sinSWmax Or 4
+        If SpgFaktorN = NFakt4 Then sinSWmax = sinSWmax Or 8
+        If SpgFaktorN = NFakt5 Then sinSWmax = sinSWmax Or 16
+        If SpgFaktorN = NFakt6 Then sinSWmax = sinSWmax Or 32
+        If SpgFaktorN = NFakt7 Then sinSWmax = sinSWmax Or 64
 
         Dim Wahl As New Auswahl
         Wahl.ShowDialog()
         ' The dialog returns one bit in sinNeuesSoll; any other value leaves the factor unchanged.
         Select Case sinNeuesSoll          'neuer sollwert
             Case 1
-                SpgFaktorN = 60
+                SpgFaktorN = NFakt1
             Case 2
-                SpgFaktorN = 138
+                SpgFaktorN = NFakt2
             Case 4
-                SpgFaktorN = 240
+                SpgFaktorN = NFakt3
             Case 8
-                SpgFaktorN = 80
+                SpgFaktorN = NFakt4
             Case 16
-                SpgFaktorN = 1
+                SpgFaktorN = NFakt5
             Case 32
-                SpgFaktorN = 250
+                SpgFaktorN = NFakt6
             Case 64
-                SpgFaktorN = 1
+                SpgFaktorN = NFakt7
         End Select
         ' The display is refreshed only when the dialog was confirmed, parameters are loaded, the
         ' value changed and the parameter window is showing.
@@ -178,31 +178,31 @@ Partial Public Class Form1
         SpgFaktorGalt = SpgFaktorG
         bolFlag = False
         sinSWmax = 0                       'anzuzeigende Sollwerte
-        If SpgFaktorG = 60 Then sinSWmax = sinSWmax Or 1
-        If SpgFaktorG = 138 Then sinSWmax = sinSWmax Or 2
-        If SpgFaktorG = 240 Then sinSWmax = sinSWmax Or 4
-        If SpgFaktorG = 80 Then sinSWmax = sinSWmax Or 8
-        If SpgFaktorG = 240 Then sinSWmax = sinSWmax Or 16
-        If SpgFaktorG = 250 Then sinSWmax = sinSWmax Or 32
-        If SpgFaktorG = 1 Then sinSWmax = sinSWmax Or 64
+        If SpgFaktorG = GFakt1 Then sinSWmax = sinSWmax Or 1
+        If SpgFaktorG = GFakt2 Then sinSWmax = sinSWmax Or 2
+        If SpgFaktorG = GFakt3 Then sinSWmax = sinSWmax Or 4
+        If SpgFaktorG = GFakt4 Then sinSWmax = sinSWmax Or 8
+        If SpgFaktorG = GFakt5 Then sinSWmax = sinSWmax Or 16
+        If SpgFaktorG = GFakt6 Then sinSWmax = sinSWmax Or 32
+        If SpgFaktorG = GFakt7 Then sinSWmax = sinSWmax Or 64
 
         Dim Wahl As New Auswahl
         Wahl.ShowDialog()
         Select Case sinNeuesSoll 'neuer Sollwert
             Case 1
-                SpgFaktorG = 60
+                SpgFaktorG = GFakt1
             Case 2
-                SpgFaktorG = 138
+                SpgFaktorG = GFakt2
             Case 4
-                SpgFaktorG = 240
+                SpgFaktorG = GFakt3
             Case 8
-                SpgFaktorG = 80
+                SpgFaktorG = GFakt4
             Case 16
-                SpgFaktorG = 240
+                SpgFaktorG = GFakt5
             Case 32
-                SpgFaktorG = 250
+                SpgFaktorG = GFakt6
             Case 64
-                SpgFaktorG = 1
+                SpgFaktorG = GFakt7
         End Select
         If bolFlag = True And Paramgeladen = True Then
             If SpgFaktorGalt <> SpgFaktorG And Me.ParameterFenster.Visible = True Then ParameterAnzeigen()

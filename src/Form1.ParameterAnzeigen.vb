@@ -7,7 +7,7 @@ Partial Public Class Form1
 		' On a data error the rest of the upload is dropped and the protocol search restarts at
 		' protocol 1. The current Baud and HS are kept as the old values first.
 		If DatenFehler <> 0 Then
-			MsgBox(strtexte(72), 48, "ParaWin")
+			MsgBox(strtexte(72), MsgBoxStyle.Exclamation, "ParaWin")
 			Task = ""
 			ProtNummer = 1
 			BaudAlt = Baud

@@ -137,8 +137,8 @@ Partial Public Class Form1
 
 
         'Defaultwerte für Online-Soll- und Istwerttest 
-        SpgFaktorN = 138
-        SpgFaktorG = 138
+        SpgFaktorN = NFakt2
+        SpgFaktorG = GFakt2
         FrequenzNenn = 5000
         Hex30Geholt = False
         TimeOut.Enabled = False

@@ -50,7 +50,7 @@ Public Class Form9
     Private Sub AxSCom1_OnComm(ByVal sender As Object, ByVal e As System.EventArgs) Handles AxSCom1.OnComm
         Dim i As Integer
 
-        If AxSCom1.CommEvent <> 2 Then Exit Sub
+        If AxSCom1.CommEvent <> MSCommLib.OnCommConstants.comEvReceive Then Exit Sub
         NeuesZ = True
         buffer = AxSCom1.Input
         If DVStep = 1 Then          'Echo der Slaveadresse

@@ -200,7 +200,7 @@ Module Init
 				' Hex30Kennung runs only if it has not succeeded yet. If it still fails, the
 				' load stops before any file is opened.
 				If Hex30Geholt = False Then Call Hex30Kennung()
-				If Hex30Geholt = False Then MsgBox(strtexte(52), 48, "ParaWin") : GoTo Ende2
+				If Hex30Geholt = False Then MsgBox(strtexte(52), MsgBoxStyle.Exclamation, "ParaWin") : GoTo Ende2
 				' For .STW the name gets a "/A70-" prefix, while other types use a backslash.
 				Datei = KonPfad + "/A70-" + strProgrammtype + DateiKennung + ".KPA" 'KapFile 
 			ElseIf Dateityp.IndexOf(".KMU") <> -1 Then
@@ -214,7 +214,7 @@ Module Init
 				Next Z
 				ParamToUnit = False
 				If Hex30Geholt = False Then Call Hex30Kennung()
-				If Hex30Geholt = False Then MsgBox(strtexte(52), 48, "ParaWin") : GoTo Ende2
+				If Hex30Geholt = False Then MsgBox(strtexte(52), MsgBoxStyle.Exclamation, "ParaWin") : GoTo Ende2
 				strProgrammtype = "KMU       "
 				' The type is padded to ten characters, so the spaces are part of the file
 				' name.
@@ -231,7 +231,7 @@ Module Init
 				Next Z
 				ParamToUnit = False
 				If Hex30Geholt = False Then Call Hex30Kennung()
-				If Hex30Geholt = False Then MsgBox(strtexte(52), 48, "ParaWin") : GoTo Ende2
+				If Hex30Geholt = False Then MsgBox(strtexte(52), MsgBoxStyle.Exclamation, "ParaWin") : GoTo Ende2
 				Datei = KonPfad + "\" + strProgrammtype + DateiKennung + ".KPA" 'KapFile
 
 			End If
@@ -259,7 +259,7 @@ Module Init
 			' below.
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch
-			MsgBox("Can't open file " + Datei, 48, "ParaWin")
+			MsgBox("Can't open file " + Datei, MsgBoxStyle.Exclamation, "ParaWin")
 			GoTo Ende2
 		End Try
 		Dim Zähler As Short = 0
@@ -268,7 +268,7 @@ Module Init
 			Zeile = LineInput(1)
 		Loop Until EOF(1) Or Zeile = "ParaStart:"
 		If EOF(1) Then
-			MsgBox("Label 'ParaStart:' missing in file " + Datei, 48, "ParaWin")
+			MsgBox("Label 'ParaStart:' missing in file " + Datei, MsgBoxStyle.Exclamation, "ParaWin")
 			FileClose(1)
 			GoTo Ende2
 		End If
@@ -282,7 +282,7 @@ Module Init
 			cb = CShort(Zeile.IndexOf("*"))
 			' Expected layout is text*address;code;min;max;unit. A '*' at position 0 counts as
 			' missing, so the text must not be empty.
-			If cb < 1 Then MsgBox("Label '*' missing in " + Zeile + " " + Datei, 48, "ParaWin") : FileClose(1) : GoTo Ende2
+			If cb < 1 Then MsgBox("Label '*' missing in " + Zeile + " " + Datei, MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende2
 			Zeile = Zeile.Remove(cb, ca - cb)
 			strParameterText(Zähler) = Zeile
 			' Group lines contain "+++" and are stored as "text;index" with their own
@@ -342,7 +342,7 @@ Module Init
 Fehler1:
 9997:
 		' strParameterText(Zähler) already holds the text of the faulty line.
-		MsgBox("Separator ';' missing in " + strParameterText(Zähler) + Chr(13) + Chr(10) + Datei, 48, "ParaWin")
+		MsgBox("Separator ';' missing in " + strParameterText(Zähler) + vbCrLf + Datei, MsgBoxStyle.Exclamation, "ParaWin")
 		FileClose(1)
 		GoTo Ende2
 Ende:
@@ -382,7 +382,7 @@ Ende2:
 		Try
 			FileOpen(1, A, OpenMode.Input)
 		Catch
-			MsgBox("Can't open file " + A, 48, "ParaWin")
+			MsgBox("Can't open file " + A, MsgBoxStyle.Exclamation, "ParaWin")
 			GoTo Ende
 		End Try
 		Dim Counter As Byte = 0
@@ -391,7 +391,7 @@ Ende2:
 			Zeile = LineInput(1)
 		Loop Until EOF(1) Or Zeile = "TypStart:"
 		If EOF(1) Then
-			MsgBox("Label 'TypStart:' missing in file " + strProgrammtype, 48, "ParaWin")
+			MsgBox("Label 'TypStart:' missing in file " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 			FileClose(1)
 			GoTo Ende
 		End If
@@ -564,7 +564,7 @@ Ende:
 					Dialog.Dispose()
 					If DatenFehler = 0 Then Exit For
 				Next A
-				If A = 3 Then MsgBox(strtexte(41), 48, "ParaWin") : GoTo Ende
+				If A = 3 Then MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin") : GoTo Ende
 
 				' Reply bytes 4 to 8 hold type, version, day, month and year.
 				strProgrammtype = CStr(TelWert(4))
@@ -640,7 +640,7 @@ weiter:
 							Dialog.Dispose()
 							If DatenFehler = 0 Then Exit For
 						Next A
-						If A = 3 Then MsgBox(strtexte(41), 48, "ParaWin") : GoTo Ende
+						If A = 3 Then MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin") : GoTo Ende
 						SpgFaktorN = TelWert(5)
 						A = TelWert(4)
 						E = ""
@@ -765,7 +765,7 @@ Ende:
 		Try
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch
-			MsgBox("Error A3 " + strProgrammtype, 48, "ParaWin")
+			MsgBox("Error A3 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 			GoTo Ende2
 		End Try
 		Dim MomZeile, Rest As String
@@ -777,7 +777,7 @@ Ende:
 		Do
 			Zeile = LineInput(1)
 		Loop Until EOF(1) Or Zeile = Task + "Start:"
-		If EOF(1) Then MsgBox("Error 04 " + strProgrammtype, 48, "ParaWin") : FileClose(1) : GoTo Ende2
+		If EOF(1) Then MsgBox("Error 04 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende2
 
 		' The first line after the marker has the form text*address,count and gives AnaAdresse
 		' and AnaZahl.
@@ -785,7 +785,7 @@ Ende:
 		MomZeile = Zeile
 		K = CShort(Zeile.Length)
 		HK = CShort(Zeile.IndexOf("*"))
-		If HK < 1 Then MsgBox("Error 5 Actual Values", 48, "ParaWin") : FileClose(1) : GoTo Ende2
+		If HK < 1 Then MsgBox("Error 5 Actual Values", MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende2
 		Zeile = Zeile.Remove(HK, K - HK)
 		Rest = MomZeile.Remove(0, HK + 1)
 		K = CShort(Rest.Length)
@@ -801,13 +801,13 @@ Ende:
 				MomZeile = Zeile
 				K = CShort(Zeile.Length)
 				HK = CShort(Zeile.IndexOf("*"))
-				If HK < 1 Then MsgBox("Error 5" + A + "End:", 48, "ParaWin") : FileClose(1) : GoTo Ende2
+				If HK < 1 Then MsgBox("Error 5" + A + "End:", MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende2
 				Zeile = Zeile.Remove(HK, K - HK)
 				strIstwertText(Zähler3) = Zeile
 				Rest = MomZeile.Remove(0, HK + 1)
 				K = CShort(Rest.Length)
 				HK = CShort(Rest.IndexOf(","))
-				If HK < 1 Then MsgBox("Error 5" + A + "End:", 48, "ParaWin") : FileClose(1) : GoTo Ende2
+				If HK < 1 Then MsgBox("Error 5" + A + "End:", MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende2
 				IstOffset(Zähler2) = Rest.Remove(HK, K - HK).ToUpper
 				IstKenn(Zähler2) = Rest.Remove(0, HK + 1)
 				' RelTexte gets the zero-based line number and returns its text in strSollIst,
@@ -984,7 +984,7 @@ Ende:
 		Try
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch
-			MsgBox("Error F3 " + strProgrammtype, 48, "ParaWin")
+			MsgBox("Error F3 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 			GoTo Ende
 		End Try
 		Dim Zeile As String
@@ -994,7 +994,7 @@ Ende:
 		Do
 			Zeile = LineInput(1)
 		Loop Until EOF(1) Or Zeile = "RelFunkStart:"
-		If EOF(1) Then MsgBox("Error F4 " + strProgrammtype, 48, "ParaWin") : FileClose(1) : GoTo Ende
+		If EOF(1) Then MsgBox("Error F4 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende
 		Dim K, HK As Short
 		Dim MomZeile, Rest As String
 		Zähler2 = 0
@@ -1005,7 +1005,7 @@ Ende:
 				MomZeile = Zeile
 				K = CShort(Zeile.Length)
 				HK = CShort(Zeile.IndexOf("*"))
-				If HK < 1 Then MsgBox("Error 5, RelFunkEnd", 48, "ParaWin") : FileClose(1) : GoTo Ende
+				If HK < 1 Then MsgBox("Error 5, RelFunkEnd", MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende
 				Zeile = Zeile.Remove(HK, K - HK)
 				RelFunkText(Zähler2) = Zeile
 				Rest = MomZeile.Remove(0, HK + 1)
@@ -1028,7 +1028,7 @@ Ende:
 		Try
 			FileOpen(1, Datei, OpenMode.Input)
 		Catch
-			MsgBox("Error F3 " + strProgrammtype, 48, "ParaWin")
+			MsgBox("Error F3 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin")
 			GoTo Ende
 		End Try
 		Dim Zeile As String
@@ -1038,7 +1038,7 @@ Ende:
 		Do
 			Zeile = LineInput(1)
 		Loop Until EOF(1) Or Zeile = "AnaFunkStart:"
-		If EOF(1) Then MsgBox("Error F4 " + strProgrammtype, 48, "ParaWin") : FileClose(1) : GoTo Ende
+		If EOF(1) Then MsgBox("Error F4 " + strProgrammtype, MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende
 		Dim K, HK As Short
 		Dim MomZeile, Rest As String
 		Zähler2 = 0
@@ -1049,7 +1049,7 @@ Ende:
 				MomZeile = Zeile
 				K = CShort(Zeile.Length)
 				HK = CShort(Zeile.IndexOf("*"))
-				If HK < 1 Then MsgBox("Error 5, RelFunkEnd", 48, "ParaWin") : FileClose(1) : GoTo Ende
+				If HK < 1 Then MsgBox("Error 5, RelFunkEnd", MsgBoxStyle.Exclamation, "ParaWin") : FileClose(1) : GoTo Ende
 				Zeile = Zeile.Remove(HK, K - HK)
 				Rest = MomZeile.Remove(0, HK + 1)
 				' Entries land at the number after '*', not in file order. Gaps stay unset,

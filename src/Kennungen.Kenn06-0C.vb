@@ -329,7 +329,7 @@ NochmalB:
             If ParaMin(NmrSollwert) = "SU" Then
                 ' SU accepts only these four factors.
                 If Zahl <> 60 And Zahl <> 138 And Zahl <> 240 And Zahl <> 250 Then
-                    MsgBox("Factor is wrong.", 16)
+                    MsgBox("Factor is wrong.", MsgBoxStyle.Critical)
                     Exit Sub
                 End If
                 ' For addresses 080C and 080D, the factor is also kept in SpgFaktorN or

@@ -481,8 +481,7 @@ Partial Module Kennungen
             ' S3 sets only the maximum, so the minimum keeps the value left by the previous
             ' dialog.
             sinSWmax = Index
-            MsgBox(strtexte(106) _
-                , 48, "ParaWin")
+            MsgBox(strtexte(106), MsgBoxStyle.Exclamation, "ParaWin")
         Else
             ' Without a code in ParaMin only the minimum is set, and sinSWmax keeps its previous
             ' value.

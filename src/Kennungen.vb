@@ -137,7 +137,7 @@ Partial Module Kennungen
                     sinSWmin = 400
                     sinSWmax = 580
                 Case Else
-                    MsgBox("Factor is wrong.", 16)
+                    MsgBox("Factor is wrong.", MsgBoxStyle.Critical)
                     Exit Sub
             End Select
 
@@ -160,7 +160,7 @@ Partial Module Kennungen
                     sinSWmin = 400
                     sinSWmax = 580
                 Case Else
-                    MsgBox("Factor is wrong.", 16)
+                    MsgBox("Factor is wrong.", MsgBoxStyle.Critical)
                     Exit Sub
             End Select
             ParaMin(NmrSollwert) = Str(sinSWmin)
@@ -235,7 +235,7 @@ Anzeigen:
                     Case "4800" : idx = 192
                     Case "15625" : idx = 18
                     Case "62500" : idx = 0
-                    Case Else : MsgBox("Factor is wrong.", 16) : Exit Sub
+                    Case Else : MsgBox("Factor is wrong.", MsgBoxStyle.Critical) : Exit Sub
                 End Select
                 DWert1 = idx
                 If ParamAusDatei = 0 Then
@@ -252,7 +252,7 @@ Anzeigen:
                     Case "4800" : idx = 201
                     Case "9600" : idx = 192
                     Case "62500" : idx = 9
-                    Case Else : MsgBox("Factor is wrong.", 16) : Exit Sub
+                    Case Else : MsgBox("Factor is wrong.", MsgBoxStyle.Critical) : Exit Sub
                 End Select
                 DWert1 = idx
                 If ParamAusDatei = 0 Then
@@ -267,7 +267,7 @@ Anzeigen:
                     Select Case idx
                         Case 500, 250, 125, 100, 50, 20, 10
                         Case Else
-                            MsgBox("Factor is wrong.", 16)
+                            MsgBox("Factor is wrong.", MsgBoxStyle.Critical)
                             Exit Sub
                     End Select
                 End If

@@ -12,10 +12,10 @@ Partial Public Class Programmnummer
     Private Sub Programmnummer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Cancel.Text = strtexte(63)
         If strProgrammtype = "001" Or strProgrammtype = "002" Or strProgrammtype = "003" Then
-            Label1.Text = "1 =Programm für Notstrom" & Chr(13) & Chr(10) & "2 = Programm für Spitzenlastanlagen" & Chr(13) & Chr(10) & "3 = Programm für Übergabesynchronisierung"
+            Label1.Text = "1 =Programm für Notstrom" & vbCrLf & "2 = Programm für Spitzenlastanlagen" & vbCrLf & "3 = Programm für Übergabesynchronisierung"
         End If
         If strProgrammtype = "005" Or strProgrammtype = "009" Then
-            Label1.Text = "5 =Programm für parallelanlagen" & Chr(13) & Chr(10) & "9 = Programm für Inselbetriebsanlagen"
+            Label1.Text = "5 =Programm für parallelanlagen" & vbCrLf & "9 = Programm für Inselbetriebsanlagen"
         End If
         RadioButton1.Visible = False
         RadioButton2.Visible = False

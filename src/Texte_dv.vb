@@ -553,7 +553,7 @@ Module Texte_dv
         LowA = EADR - HighA * 256
         ' Rejects addresses that do not fit two bytes, i.e. above &HFFFF or negative.
         If HighA > 255 Or HighA < 0 Or LowA >= 256 Or LowA < 0 Then
-            MsgBox("Adress too low or too high.", 48 + 0, "ParaWin")
+            MsgBox("Adress too low or too high.", MsgBoxStyle.Exclamation, "ParaWin")
             Exit Sub
         End If
         If anz = 1 Then
@@ -561,7 +561,7 @@ Module Texte_dv
             ' check from failing on an old value.
             Dwert2 = 0
             If DWert1 > 255 Or DWert1 < 0 Or Dwert2 >= 256 Or Dwert2 < 0 Then
-                MsgBox("Data too low or too high.", 48 + 0, "ParaWin")
+                MsgBox("Data too low or too high.", MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
             xFehler = 0
@@ -585,27 +585,27 @@ Module Texte_dv
             ' shows the time-out text and leaves.
             If DatenFehler <> 0 Or TelWert(3) >= &HF0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 If DatenFehler = 244 Then 'DatenFehler = 244 falsche Betriebsart
-                    MsgBox(strtexte(42), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(42), MsgBoxStyle.Exclamation, "ParaWin")
                 Else
                     If DatenFehler = 245 Then 'DatenFehler = 245 Parametrierung nicht frei
-                        MsgBox(strtexte(129), 48 + 0, "ParaWin")
+                        MsgBox(strtexte(129), MsgBoxStyle.Exclamation, "ParaWin")
                     Else
-                        MsgBox(strtexte(41), 48 + 0, "ParaWin")
+                        MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin")
                         Exit Sub
                     End If
                 End If
             ElseIf DatenFehler = 244 Then 'DatenFehler = 244 falsche Betriebsart
-                MsgBox(strtexte(42), 48 + 0, "ParaWin")
+                MsgBox(strtexte(42), MsgBoxStyle.Exclamation, "ParaWin")
             Else
                 If DatenFehler = 245 Then 'DatenFehler = 245 Parametrierung nicht frei
-                    MsgBox(strtexte(129), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(129), MsgBoxStyle.Exclamation, "ParaWin")
                 Else
                     Quittung(1)
                 End If
             End If
         ElseIf anz = 2 Then
             If DWert1 > 255 Or DWert1 < 0 Or Dwert2 >= 256 Or Dwert2 < 0 Then
-                MsgBox("Data too low or too high.", 48 + 0, "ParaWin")
+                MsgBox("Data too low or too high.", MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
             xFehler = 0
@@ -622,20 +622,20 @@ Module Texte_dv
             DateiSenden.Dispose()
             If DatenFehler <> 0 Or TelWert(3) >= &HF0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
                 If DatenFehler = 244 Then 'DatenFehler = 244 bei falscher Betriebsart
-                    MsgBox(strtexte(42), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(42), MsgBoxStyle.Exclamation, "ParaWin")
                 Else
                     If DatenFehler = 245 Then 'DatenFehler = 245 Parametrierung nicht frei
-                        MsgBox(strtexte(129), 48 + 0, "ParaWin")
+                        MsgBox(strtexte(129), MsgBoxStyle.Exclamation, "ParaWin")
                     Else
-                        MsgBox(strtexte(41), 48 + 0, "ParaWin")
+                        MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin")
                         Exit Sub
                     End If
                 End If
             ElseIf DatenFehler = 244 Then 'DatenFehler = 244 bei falscher Betriebsart
-                MsgBox(strtexte(42), 48 + 0, "ParaWin")
+                MsgBox(strtexte(42), MsgBoxStyle.Exclamation, "ParaWin")
             Else
                 If DatenFehler = 245 Then 'DatenFehler = 245 Parametrierung nicht frei
-                    MsgBox(strtexte(129), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(129), MsgBoxStyle.Exclamation, "ParaWin")
                 Else
                     Quittung(2)
                 End If
@@ -678,7 +678,7 @@ Module Texte_dv
             frmStatus.ShowDialog()
             frmStatus.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
-                MsgBox(strtexte(41), 48 + 0, "ParaWin")
+                MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
             Adr = CInt("&H" & AdrH) * 256
@@ -700,7 +700,7 @@ Module Texte_dv
             frmStatus.ShowDialog()
             frmStatus.Dispose()
             If DatenFehler <> 0 Then 'DatenFehler = 2 - 10 bei ausgeschalteten Versorgungsspannung oder defektem Anschlusskabel
-                MsgBox(strtexte(41), 48 + 0, "ParaWin")
+                MsgBox(strtexte(41), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
             Adr = CInt("&H" & AdrH) * 256
@@ -779,7 +779,7 @@ Module Texte_dv
                     DatenSenden(1, "012E")
                 End If
                 If (bytSollwert(&H2E) And &H80) <> 0 Then
-                    MsgBox(strtexte(107), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(107), MsgBoxStyle.Exclamation, "ParaWin")
                 End If
                 NmrSollwert = 0
             ElseIf Param = "012E" And bit = 2 Then
@@ -789,14 +789,14 @@ Module Texte_dv
                     DatenSenden(1, "012E")
                 End If
                 If (bytSollwert(&H2E) And &H80) <> 0 Then
-                    MsgBox(strtexte(107), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(107), MsgBoxStyle.Exclamation, "ParaWin")
                 End If
                 NmrSollwert = 0
             Else
                 ' And binds tighter than Or, so this reads (bit = 253) Or (bit = 254) for 012E.
                 ' Clearing either bit always shows warning 107.
                 If Param = "012E" And bit = 253 Or Param = "012E" And bit = 254 Then
-                    MsgBox(strtexte(107), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(107), MsgBoxStyle.Exclamation, "ParaWin")
                 End If
                 If Param = "012E" And bit = 253 Then
                     NmrSollwert = 0
@@ -1007,11 +1007,11 @@ Module Texte_dv
             If Nmr = 342 Then   ' als sehr gut wird die Übertragung bei dieser Variante angesehen, Fehlerquelle bei Berechnung
                 'des max. gen. Stromes in Param 155 und Param156 bei 2S070, 2S080
                 If Fnenn = 0 Then
-                    MsgBox("Value 0156 is 0000", 48 + 0, "ParaWin")
+                    MsgBox("Value 0156 is 0000", MsgBoxStyle.Exclamation, "ParaWin")
                     Exit Sub
                 End If
                 If ParamAusGerät = True Then
-                    MsgBox(strtexte(108), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(108), MsgBoxStyle.Exclamation, "ParaWin")
                 End If
                 For i = 32 To 35
                     ' CByte throws OverflowException if the scaled value exceeds 255; these bytes
@@ -1070,7 +1070,7 @@ Module Texte_dv
                 End If
                 NmrSollwert = 0
                 If (bytSollwert(&H2E) And &H80) <> 0 Then ' oder ist relevant ?? 
-                    MsgBox(strtexte(107), 48 + 0, "ParaWin")
+                    MsgBox(strtexte(107), MsgBoxStyle.Exclamation, "ParaWin")
                 End If
                 Exit Sub
             End If
