@@ -31,8 +31,8 @@ Partial Module Kennungen
             If i < 0 Then
                 i = i + 65535 + 1
             End If
-            HighB = CInt(i \ 256)
-            LowB = CInt(i - HighB * 256)
+            HighB = i \ 256
+            LowB = i - HighB * 256
             DWert1 = HighB
             Dwert2 = LowB
             ' With a loaded parameter file the value is only written into bytSollwert, and nothing
@@ -50,10 +50,7 @@ Partial Module Kennungen
 	Public Sub WertAnzeigen0D(ByVal A As String, ByVal B As String)
         Dim C As Integer
         Dim d As Integer
-        Dim pre As String
         Dim rund As Single
-
-        pre = "c"
 
         ' An empty B means the value is read from the loaded set, high byte first. Otherwise B
         ' itself is the hex text of the raw value.
@@ -68,7 +65,6 @@ Partial Module Kennungen
 
         If C >= 32768 Then
             C = C - 65536
-            pre = "i"
         End If
         rund = CInt(C / 100)
         rund = rund / 100
@@ -224,8 +220,8 @@ Partial Module Kennungen
             If Kenn = 34 And i < 0 Then i = i + 65535 + 1
             ' The value goes out high byte first, the same order WertAnzeigen0D reads it back from
             ' bytSollwert.
-            HighB = CInt(i \ 256)
-            LowB = CInt(i - HighB * 256)
+            HighB = i \ 256
+            LowB = i - HighB * 256
             DWert1 = HighB
             Dwert2 = LowB
             If Not ParamAusDatei Then
@@ -482,10 +478,10 @@ Partial Module Kennungen
                 DWert1 = sinNeuesSoll
                 If Not ParamAusDatei Then
                     Call DatenSenden(1, strT)
-                    Call BitAnhängigkeit(1, strT, CInt(&HFE))
+                    Call BitAnhängigkeit(1, strT, &HFE)
                 Else
                     bytSollwert(EADR) = CByte(sinNeuesSoll)
-                    Call BitAnhängigkeit(1, strT, CInt(&HFE))
+                    Call BitAnhängigkeit(1, strT, &HFE)
                 End If
             End If
         End If
@@ -511,10 +507,10 @@ Partial Module Kennungen
 		' on it.
 		If (C And 1) = 1 Then
 			strSollIst = strtexte(21) '"Setup"
-			RetListe = CStr(0)
+			RetListe = "0"
 		Else
 			strSollIst = strtexte(22) '"Produktion"
-			RetListe = CStr(1)
+			RetListe = "1"
 		End If
 		Länge()
 

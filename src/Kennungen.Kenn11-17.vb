@@ -48,7 +48,7 @@ Partial Module Kennungen
             strTemp = Init.ParaAdr(Init.NmrSollwert)
             ' The hex address becomes an index into bytSollwert, relative to the page base AdrH *
             ' 256. For example, ParaAdr "1A3" with AdrH "1" gives 0x1A3 - 0x100 = 419 - 256 = 163.
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             ' RetListe is compared as a string, and any value other than "0" or "1" writes
             ' nothing.
@@ -95,14 +95,14 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             ' This uses the same page offset as Werteingeben11: the address minus AdrH * 256
             ' indexes bytSollwert.
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         ' RetListe uses the same coding as the answer, 0 for bit set and 1 for bit clear.
         If (Wert And 2) = 2 Then
@@ -145,7 +145,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -179,12 +179,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 4) = 4 Then
             Init.strSollIst = Init.strtexte(21)
@@ -226,7 +226,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -260,12 +260,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 8) = 8 Then
             Init.strSollIst = Init.strtexte(21)
@@ -307,7 +307,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -341,12 +341,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 16) = 16 Then
             Init.strSollIst = Init.strtexte(21)
@@ -388,7 +388,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -422,12 +422,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 32) = 32 Then
             Init.strSollIst = Init.strtexte(21)
@@ -469,7 +469,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -503,12 +503,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 64) = 64 Then
             Init.strSollIst = Init.strtexte(21)
@@ -551,7 +551,7 @@ Partial Module Kennungen
         If Init.bolFlag = True Then
             Dim strTemp As String
             strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - CDbl(Val("&H" & Init.AdrH) * 256))
+            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
             AntwortZ = Init.RetListe
             Select Case AntwortZ
                 Case "0"
@@ -585,12 +585,12 @@ Partial Module Kennungen
         Dim Wert As Integer
 
         If B = "" Then
-            Wert = CDbl(Val("&H" & A))
+            Wert = Val("&H" & A)
             Longint = Val("&H" & Init.AdrH) * 256
             Longint = Wert - Longint
             Wert = Init.bytSollwert(Longint)
         Else
-            Wert = CDbl(Val("&H" & B))
+            Wert = Val("&H" & B)
         End If
         If (Wert And 128) = 128 Then
             Init.strSollIst = Init.strtexte(21)

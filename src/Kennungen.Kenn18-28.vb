@@ -191,7 +191,7 @@ sp18:
         Dim S As Integer
         Dim F20 As FText
         Dim SP, SP1 As Integer
-        Dim D1, D2, D3 As String
+        Dim D1, D3 As String
 
         D1 = strParameterText(NmrSollwert)
         S = D1.IndexOf("-")
@@ -204,7 +204,6 @@ sp18:
         sinSWmax = VB.Val(ParaMax(NmrSollwert))
         S = Len(strSollIst) - 2
         SWText = strSollIst.Remove(2, S)
-        SWText = SWText
         F20 = New FText()
 
         F20.ShowDialog()
@@ -315,7 +314,6 @@ sp18:
             TitelText = D
         End If
         SWText = strtexte(23)
-        Dim abz As String = ParaAdr(NmrSollwert)
         WertAnzeigen21(ParaAdr(NmrSollwert), ParaMin(NmrSollwert))
         F21 = New Form8()
         F21.ShowDialog()
@@ -529,7 +527,7 @@ sp18:
         Dim S As Integer
         Dim F23 As FText
         Dim SP, SP1 As Integer
-        Dim D1, D2, D3 As String
+        Dim D1, D3 As String
 
         D1 = strParameterText(NmrSollwert)
         S = D1.IndexOf("-")
@@ -542,7 +540,6 @@ sp18:
         sinSWmax = VB.Val(ParaMax(NmrSollwert))
         S = Len(strSollIst) - 2
         SWText = strSollIst.Remove(2, S)
-        SWText = SWText
         F23 = New FText()
 
         F23.ShowDialog()

@@ -30,7 +30,6 @@ Partial Module Kennungen
 
     Sub Werteingeben29(ByVal a As Integer)
         Dim tmp As Integer
-        Dim Index As Integer
 
         Dim S As String
         S = strParameterText(NmrSollwert)
@@ -333,7 +332,7 @@ Partial Module Kennungen
     End Sub
 
     Sub WerteingebenD2(ByVal a As Integer)
-        Dim tmp As Integer, DrehwinkelO As Integer, DrehwinkelU As Integer
+        Dim tmp As Integer, DrehwinkelO As Integer
         Dim tmn As Single, DrehwinkelODez As Single, DrehwinkelUDez As Single
         ' The counts per turn are a big-endian word whose address depends on the file type. For
         ' any other type DrehwinkelO stays 0, and both words are written as 0.
@@ -439,9 +438,8 @@ Partial Module Kennungen
             Else
                 tmp = CInt("&H" & B)
             End If
-            intIndex = CInt(DrehwinkelO)
             ' Only the upper word is read back: 1500 * 360 / 3600 - 120 = 30, shown as "+/-30".
-            Dim DrehwinkelDez As Single = CSng(tmp * 360 / intIndex)
+            Dim DrehwinkelDez As Single = CSng(tmp * 360 / DrehwinkelO)
             DrehwinkelDez = DrehwinkelDez - 120
             If DrehwinkelDez > 360 Then DrehwinkelDez = 360
             Dim T As String = CStr(CLng(DrehwinkelDez))
@@ -454,7 +452,7 @@ Partial Module Kennungen
     Sub WerteingebenD3(ByVal a As Integer)
         Dim tmp As Integer
         Dim Index As Integer
-        Index = CInt(bytSollwert(CInt("&H42")) * 256 + bytSollwert(CInt("&H43")))
+        Index = bytSollwert(CInt("&H42")) * 256 + bytSollwert(CInt("&H43"))
         ' Index is the divisor of the scaling below. A stored word of 0 therefore ends here
         ' without a dialog and clears NmrSollwert.
         If Index = 0 Then
@@ -522,7 +520,7 @@ Partial Module Kennungen
         Dim tmp As Integer
         Dim intIndex As Integer
         Dim Index As Integer
-        Index = CInt(bytSollwert(CInt("&H42")) * 256 + bytSollwert(CInt("&H43")))
+        Index = bytSollwert(CInt("&H42")) * 256 + bytSollwert(CInt("&H43"))
         Dim wert As Single
         If B = "" Then
 
@@ -533,7 +531,7 @@ Partial Module Kennungen
             wert = bytSollwert(intIndex)
 
         Else
-            wert = CSng(Val("&H" & B))
+            wert = Val("&H" & B)
         End If
         If ParaMin(NmrSollwert) <> "S2" Then
             wert = wert - 49
@@ -546,7 +544,7 @@ Partial Module Kennungen
     End Sub
 
     Sub WerteingebenD4(ByVal a As Integer)
-        Dim Ss As String, tmp As Integer, Drehzahl As Integer, NN As Integer
+        Dim tmp As Integer, NN As Integer
         Dim adresse As String, NN2 As Integer
         adresse = ParaAdr(NmrSollwert)
         If Dateityp.IndexOf(".STW") <> -1 Then

@@ -65,7 +65,6 @@ Partial Module Kennungen
             iA = Val("&H" & B)
         End If
         If inmax <> 0 Then
-            I = inmax
             ' The angle is 360 * raw / inmax, clamped to 0..360. With inmax 1000, a raw value of
             ' 250 gives 90. A file type not listed keeps inmax 0, and then nothing is shown.
             Dim R As Single = (360 * iA) / inmax
@@ -73,8 +72,7 @@ Partial Module Kennungen
                 R = 0
             End If
             If R > 360 Then R = 360
-            Dim SW As String = CStr(CLng(R))
-            strSollIst = SW
+            strSollIst = CStr(CLng(R))
             Länge()
         End If
     End Sub

@@ -208,9 +208,9 @@ Partial Module Kennungen
         ' separator is then used to append ".0" or ",0" to whole numbers.
         pt = 4.5
         If pt = "4.5" Then
-            pt = CStr(".")
+            pt = "."
         Else
-            pt = CStr(",")
+            pt = ","
         End If
         ZahlS = strSollIst.IndexOf(pt)
         If ZahlS = -1 Then

@@ -164,7 +164,7 @@ exitsub:
         ' scale 200 and raw 100 with the bit clear give 81.6.
         If (bytSollwert(&H6F) And &H4) = 0 Then
             sngWert = CSng(lngWert / (256 - 11))
-            sngWert = CSng(sngWert * lngWertMPI)
+            sngWert = sngWert * lngWertMPI
         Else
             sngWert = CSng(lngWert / (256 - 60) * (lngWertMPI - 49))
         End If
@@ -204,7 +204,7 @@ exitsub:
 
         If (bytSollwert(&H6F) And &H8) = 0 Then
             sngWert = CSng(lngWert / (256 - 11))
-            sngWert = CSng(sngWert * lngWertMPI)
+            sngWert = sngWert * lngWertMPI
         Else
             sngWert = CSng(lngWert / (256 - 60) * (lngWertMPI - 49))
         End If
@@ -238,11 +238,11 @@ exitsub:
         ' With bit 4 of byte 5D set the raw value is the parameter, otherwise byte 7A and B is
         ' ignored; both lose 49, so 392 * (63 hex - 49) / 196 = 100.
         If (bytSollwert(&H5D) And 16) = 16 Then         'F005 Neue Programmversion 017 eeprom 521
-            sngWert = CSng(Val("&H" & B) - 49)
+            sngWert = Val("&H" & B) - 49
         Else
             sngWert = (bytSollwert(&H7A)) - 49            'Modul 2 letzte absolute Nachkommastelle 
         End If
-        sngWert = CSng(sngWert * lngWert / 196)
+        sngWert = sngWert * lngWert / 196
 
         intTemp = CInt(sngWert)
         strSollIst = CStr(intTemp)

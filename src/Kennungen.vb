@@ -49,8 +49,8 @@ Partial Module Kennungen
             ' The value is split big-endian: the high byte goes to EADR and the low byte to EADR +
             ' 1. For example, 1000 gives 3 and 232.
             idx = CInt(sinNeuesSoll)
-            HighB = CInt(idx \ 256)
-            LowB = CInt(idx - (HighB * 256))
+            HighB = idx \ 256
+            LowB = idx - (HighB * 256)
             DWert1 = HighB
             Dwert2 = LowB
             ' With no parameter file loaded, the bytes go to the device. Otherwise they only
@@ -272,8 +272,8 @@ Anzeigen:
                     End Select
                 End If
 
-                HighB = CInt(idx \ 256)
-                LowB = CInt(idx - (HighB * 256))
+                HighB = idx \ 256
+                LowB = idx - (HighB * 256)
                 DWert1 = HighB
                 Dwert2 = LowB
                 If ParamAusDatei = 0 Then
@@ -357,8 +357,8 @@ Anzeigen:
             ' Stored in tenths, for example 12.3 gives 123.
             idx = CInt(sinNeuesSoll * 10)
 
-            HighB = CInt(idx \ 256)
-            LowB = CInt(idx - (HighB * 256))
+            HighB = idx \ 256
+            LowB = idx - (HighB * 256)
             DWert1 = HighB
             Dwert2 = LowB
             If ParamAusDatei = 0 Then
@@ -444,8 +444,8 @@ Anzeigen:
             ' Stored in hundredths, for example 50 gives 5000, which is high byte 19 and low byte
             ' 136.
             idx = CInt(sinNeuesSoll * 100)
-            HighB = CInt(idx \ 256)
-            LowB = CInt(idx - (HighB * 256))
+            HighB = idx \ 256
+            LowB = idx - (HighB * 256)
             DWert1 = HighB
             Dwert2 = LowB
             If ParamAusDatei = 0 Then
@@ -531,8 +531,8 @@ Pa:         sinSWmin = Val(ParaMin(NmrSollwert))
             If idx < 0 Then
                 idx = idx + 65536
             End If
-            HighB = CInt(idx \ 256)
-            LowB = CInt(idx - (HighB * 256))
+            HighB = idx \ 256
+            LowB = idx - (HighB * 256)
             DWert1 = HighB
             Dwert2 = LowB
             If ParamAusDatei = 0 Then

@@ -214,7 +214,6 @@ Module Module_KMU
         Dim DialogText As String
         Dim Diff As Integer
         Dim DWert As Integer
-        Dim IdxString As String
         Dim Frm As JaNein
 
         DialogText = strParameterText(Init.NmrSollwert)
@@ -255,8 +254,7 @@ Module Module_KMU
             ' Clearing the field first means entry "1" leaves it zero and entry "0" sets exactly
             ' the Und bits. Every bit outside the field keeps its value.
             DWert = DWert And Oder
-            IdxString = RetListe
-            Select Case IdxString
+            Select Case RetListe
                 Case "0"
                     Diff = DWert Or Und
                 Case "1"
@@ -297,7 +295,7 @@ Module Module_KMU
         End If
         ' Not of a 32-bit Oder also sets bits 16 to 31. The word never exceeds 16 bits, so the And
         ' keeps just the field; for example, Not &HFFCF masks &H30.
-        EADR = CInt(Not Oder)
+        EADR = Not Oder
         If (HistWert And EADR) = Und Then
             strSollIst = strtexte(21)
         Else
@@ -321,8 +319,8 @@ Module Module_KMU
             TitelText = DialogText
         End If
         ' Val reads only the leading number, so "50 V" gives 50 and an empty limit gives 0.
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen60(ParaAdr(NmrSollwert), "")
@@ -381,8 +379,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen61(ParaAdr(NmrSollwert), "")
@@ -434,8 +432,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen62(ParaAdr(NmrSollwert), "")
@@ -481,15 +479,14 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form3
-        Dim SNS As Single
         DialogText = strParameterText(Init.NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen63(ParaAdr(NmrSollwert), "")
@@ -502,8 +499,7 @@ Module Module_KMU
             DialogText = ParaAdr(NmrSollwert)  ' Adresse aus der Datei wird geholt
             EADR = CInt("&H" & DialogText) - CInt("&H" & AdrH) * 256  ' kuhsespezifisch!
             ' The raw word is the value times 256, so 1.5 gives 384.
-            SNS = sinNeuesSoll * 256
-            Diff = CInt(SNS)
+            Diff = CInt(sinNeuesSoll * 256)
             HighB = Diff \ 256
             LowB = Diff - (HighB * 256)
             DWert1 = HighB
@@ -545,8 +541,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen64(ParaAdr(NmrSollwert), "")
@@ -596,15 +592,14 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        Dim SNS As Single
         DialogText = strParameterText(Init.NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen65(ParaAdr(NmrSollwert), "")
@@ -618,8 +613,7 @@ Module Module_KMU
             EADR = CInt("&H" & DialogText) - CInt("&H" & AdrH) * 256  ' kuhsespezifisch!
             ' The raw word is the value times 0.63, rounded, so 1000 gives 630. Not every value
             ' survives the round trip: 1001 gives 631, which reads back as 1002.
-            SNS = CSng(sinNeuesSoll * 0.63)
-            Diff = CInt(SNS)
+            Diff = CInt(CSng(sinNeuesSoll * 0.63))
             HighB = Diff \ 256
             LowB = Diff - (HighB * 256)
             DWert1 = HighB
@@ -661,8 +655,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen66(ParaAdr(NmrSollwert), "")
@@ -716,8 +710,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen67(ParaAdr(NmrSollwert), "")
@@ -772,8 +766,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen68(ParaAdr(NmrSollwert), "")
@@ -827,8 +821,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen69(ParaAdr(NmrSollwert), "")
@@ -884,8 +878,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen70(ParaAdr(NmrSollwert), "")
@@ -938,8 +932,8 @@ Module Module_KMU
             DialogText = DialogText.Remove(0, Diff + 1)
             TitelText = DialogText
         End If
-        sinSWmin = CSng(Val(ParaMin(NmrSollwert)))
-        sinSWmax = CSng(Val(ParaMax(NmrSollwert)))
+        sinSWmin = Val(ParaMin(NmrSollwert))
+        sinSWmax = Val(ParaMax(NmrSollwert))
         SWText = strtexte(18) & ParaMin(NmrSollwert) & " - " & ParaMax(NmrSollwert) & " " & ParaDim(NmrSollwert)
         ' SollwertListe, Nachkommastellen Lesen
         WertAnzeigen71(ParaAdr(NmrSollwert), "")
