@@ -462,8 +462,7 @@ Next2:
 Next1:
                ' DefaultButton2 makes No the default, so pressing Enter does not write to the
                ' device.
-               Dim dd As MsgBoxStyle = MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2
-               Dim f As MsgBoxResult = MsgBox(strtexte(80) + strAnz, dd, "ParaWin")
+               Dim f As MsgBoxResult = MsgBox(strtexte(80) + strAnz, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2, "ParaWin")
                If f = MsgBoxResult.No Then
                    GoTo Ende1
                End If

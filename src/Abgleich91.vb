@@ -443,7 +443,7 @@ Okay:
         If bolFlag = True Then
             ' Only a complete step list below sets bolFlag again.
             bolFlag = False
-            Dim datei As String
+            Dim Datei As String
             Dim i As Short
             Dim x As Short
             Dim I1 As Short

@@ -312,14 +312,14 @@ ErrorBack3:
 
     Public Sub WertHolen3()
         Dim frmStatus As Form9 = New Form9
-        Dim i As Byte
+        Dim bytAnzahl As Byte
         Dim Wert(0 To 3) As Integer
         Dim Wert1(0 To 3) As Integer
         Dim Wert2(0 To 3) As Integer
 
         ' Each read rewrites TelWert(6), so the caller's value is kept here and put back before
         ' the second and third reads. It must fit in a Byte (0 to 255) or this assignment fails.
-        i = TelWert(6)
+        bytAnzahl = TelWert(6)
         HighA = EADR \ 256
         LowA = EADR - (HighA * 256)
 
@@ -345,7 +345,7 @@ ErrorBack3:
         TelWert(3) = 5
         TelWert(4) = HighA
         TelWert(5) = LowA
-        TelWert(6) = i
+        TelWert(6) = bytAnzahl
 
         frmStatus.ShowDialog()
 
@@ -363,7 +363,7 @@ ErrorBack3:
         TelWert(3) = 5
         TelWert(4) = HighA
         TelWert(5) = LowA
-        TelWert(6) = i
+        TelWert(6) = bytAnzahl
 
         frmStatus.ShowDialog()
 

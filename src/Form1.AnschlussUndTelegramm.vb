@@ -139,10 +139,8 @@ Partial Public Class Form1
 
             If sfd.ShowDialog() <> DialogResult.OK Then sfd.FileName = ""
             If sfd.FileName <> "" Then
-                Dim File As String
-                File = sfd.FileName
                 Try
-                    FileOpen(2, File, OpenMode.Output)    '2 zum Datei anlegen
+                    FileOpen(2, sfd.FileName, OpenMode.Output)    '2 zum Datei anlegen
                     B = True
                 Catch s As Exception
                     B = False   'wenn nicht zur Verfügung steht.
@@ -472,11 +470,6 @@ Ende:
             AxSCom2.InputLen = AxSCom2.InBufferCount
             o = AxSCom2.Input
             buffer = o
-            Dim iV As Integer
-            For iV = buffer.GetLowerBound(0) To buffer.GetUpperBound(0)
-                Dim iObject As Integer
-                iObject = buffer(iV)
-            Next iV
 
 
             'nur für Windows Slave

@@ -456,7 +456,6 @@ Partial Public Class Form1
             CloseParam()
             Exit Sub
         End If
-        StringTemp = AnaAdresse
         ' Remove(2, 2) below needs at least four characters. A shorter address gets leading
         ' zeros, e.g. "1A0" becomes "01A0" and "A0" becomes "00A0".
         If Len(AnaAdresse) < 4 Then AnaAdresse = AnaAdresse.PadLeft(4, "0"c)

@@ -418,7 +418,6 @@ Partial Public Class Form1
         FiloDlg.ShowDialog()
         ' Reset before the cancel check, so cancelling the dialog also leaves the byte count at 0.
         ParaBytes = 0
-        Dim SpeicherZeit As DateTime
         Dim RowPos As Short
         ' An empty name means the dialog was cancelled.
         If FiloDlg.FileName = "" Then Exit Sub
@@ -441,10 +440,9 @@ Partial Public Class Form1
         Finally
             FileClose(1)
         End Try
-        SpeicherZeit = System.IO.File.GetLastWriteTime(FiloDlg.FileName)
         ' The file's last write time is shown as the setpoint date, not a value stored in the
         ' file.
-        SpeicherDatum = SpeicherZeit
+        SpeicherDatum = System.IO.File.GetLastWriteTime(FiloDlg.FileName)
         'Jetzt wird das Parameterfenster aufgebaut: mit Struktur des Konfigurationsfiles + die Daten aus der Datei oder aus Gerät
         KonDateiGeladen = False 'Flag testen bevor Parameterdatei geladen wird
         Hex30Geholt = False

@@ -74,8 +74,6 @@ Partial Public Class Form1
             Case "SollwerteZumGerät"
                 ParamZumGerätStart()
         End Select
-        Dim zzzz As Integer
-        zzzz = 9999
     End Sub
     ''' <summary>
     ''' ProtNummer must start at 1, and the old baud rate and handshake are kept so InCfg can tell
@@ -348,8 +346,6 @@ Partial Public Class Form1
             'Handshake fertig
 
         End If
-        Dim zzzz As Integer
-        zzzz = 9999
     End Sub
     Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
         ' The analog display is closed before a calibration dialog opens.
@@ -510,7 +506,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ParaWahl_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ParaWahl.MouseDown
-        Dim Punkt As New Point(e.X, e.Y) ' Deklaration des Startpunktes im Koordinatensystem.
         Dim StBt As String
 
         StBt = vbNullString
@@ -547,7 +542,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ParameterFenster_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ParameterFenster.MouseDown
-        Dim Punkt As New Point(e.X, e.Y) ' Deklaration des Startpunktes im Koordinatensystem.
         Dim StBt As String
 
         StBt = vbNullString

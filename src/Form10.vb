@@ -107,8 +107,6 @@ Partial Public Class Form10
 
     Public Function PortTest(ByRef COMPortNummer As Short) As Boolean
 
-        Dim errCode As Integer
-
         ' A port counts as working if it opens; it is closed again whatever the outcome.
         AxSCom2.CommPort = COMPortNummer
         Try
@@ -118,7 +116,6 @@ Partial Public Class Form10
             PortTest = False
         End Try
 
-        errCode = 9999
         AxSCom2.PortOpen = False
 
     End Function

@@ -63,8 +63,7 @@ Public Class UhrStell
         TelWert(9) = Jetzt.Day
         TelWert(10) = Jetzt.Month
         ' Sent as a two-digit year, e.g. 2024 gives 24.
-        Dim i As Integer = Jetzt.Year - 2000
-        TelWert(11) = i
+        TelWert(11) = Jetzt.Year - 2000
 
         Task = "2"
 
