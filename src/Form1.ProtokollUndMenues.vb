@@ -5,7 +5,7 @@ Partial Public Class Form1
     ''' before IstwerteZeigen.
     ''' </summary>
     Private Sub Rücksprung()    'Rücksprung von MulTasker
-        Select Case Init.Task
+        Select Case Task
             Case "IstwerteHolen"    'Zurückspringende Logik im MulTasker nach Lesen der Istwerte
                 IstWerteGeholt = False
                 IstwerteZeigen()
@@ -33,7 +33,7 @@ Partial Public Class Form1
     End Sub
     ''' <summary>
     ''' Called when a transfer ends. It stops the timeout, sets DatenFehler from the reply, then
-    ''' continues the step named in Init.Task. Rücksprung dispatches the same tasks but shows actual
+    ''' continues the step named in Task. Rücksprung dispatches the same tasks but shows actual
     ''' values with IstWerteGeholt False.
     ''' </summary>
     Public Sub DatenVKEnde()
@@ -41,15 +41,15 @@ Partial Public Class Form1
             AxSCom2.PortOpen = False    'Prophylaktisches Schließen: Bei der Analog-Eingabe muss der Port offen bleiben
         Catch exp As Exception
         End Try
-        Init.DatenHolenAktiv = False 'Das Holen von Parametern zum Gerät/Display bzw. Istwerten wurde abgeschlossen: Aktionen:
+        DatenHolenAktiv = False 'Das Holen von Parametern zum Gerät/Display bzw. Istwerten wurde abgeschlossen: Aktionen:
         TimeOut.Enabled = False ' Timeout-Überwachung bei Datenübertragung
         ' Later checks overwrite earlier ones, so a device error code of 240 or more in byte 3
         ' replaces checksum error 2 in DatenFehler.
-        If Init.TelWert(Init.Zist) <> Init.CheckSumme Then Init.DatenFehler = 2
-        If Init.TelWert(3) >= 240 Then Init.DatenFehler = Init.TelWert(3)
-        If Init.TelWert(3) = 244 Then Init.DatenFehler = 244 'CheckSummen-Fehler des Displays bzw. Problem beim Setzen der Variablen
-        If Init.TelWert(3) = 245 Then Init.DatenFehler = 245 'Overrun-Fehler des Displays
-        Select Case Init.Task   'Zurückspringende Logik im MulTasker nach Lesen der Parameter
+        If TelWert(Zist) <> CheckSumme Then DatenFehler = 2
+        If TelWert(3) >= 240 Then DatenFehler = TelWert(3)
+        If TelWert(3) = 244 Then DatenFehler = 244 'CheckSummen-Fehler des Displays bzw. Problem beim Setzen der Variablen
+        If TelWert(3) = 245 Then DatenFehler = 245 'Overrun-Fehler des Displays
+        Select Case Task   'Zurückspringende Logik im MulTasker nach Lesen der Parameter
             Case "IstwerteHolen"    'Zurückspringende Logik im MulTasker nach Lesen der Istwerte
                 IstWerteGeholt = True
                 IstwerteZeigen()
@@ -80,11 +80,11 @@ Partial Public Class Form1
     ''' what changed.
     ''' </summary>
     Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click 'Anzeigegerät suchen
-        Init.ProtNummer = 1 'Im Sub ProtokollSuchen() wird nach jedem ersuchten Protokoll
-        'Init.ProtNummer um 1 erhöht: Aktion starten. Beim Start: zuerst einmal auf 1 setzen
-        Init.BaudAlt = Init.Baud    'Bei InCfg() wird neueingestellte Baudrate und Handshake
-        Init.HSAlt = Init.HS 'in ParaWin.cfg abgelegt
-        'Init.Baud, Init.HS: Merken
+        ProtNummer = 1 'Im Sub ProtokollSuchen() wird nach jedem ersuchten Protokoll
+        'ProtNummer um 1 erhöht: Aktion starten. Beim Start: zuerst einmal auf 1 setzen
+        BaudAlt = Baud    'Bei InCfg() wird neueingestellte Baudrate und Handshake
+        HSAlt = HS 'in ParaWin.cfg abgelegt
+        'Baud, HS: Merken
         ProtokollSuchen()
     End Sub
 
@@ -101,113 +101,113 @@ Partial Public Class Form1
 
         Form = New Form9
         ProtText.Focus() 'Info, welches Protokoll abgesucht wird
-        Init.DatenHolenAktiv = False
-        Init.Task = ""
+        DatenHolenAktiv = False
+        Task = ""
         ProtText.Visible = True
         TimerProt.Enabled = False   'Neuer Durchlauf
-        If Init.ProtNummer = 1 Then
-            ProtText.Text = Init.strtexte(103)
-            Init.Baud = "9600"
-            Init.HS = False 'Anzeigegerät an IPC-Com ohne Handshake. Abfrage, ob Commportposition und Handshake übereinstimmen
-            Init.TelWert(0) = &HFE
-            Init.TelWert(1) = 55
-            Init.TelWert(2) = 7
-            Init.TelWert(3) = 5
-            Init.TelWert(4) = 0
-            Init.TelWert(5) = &H30
-            Init.TelWert(6) = &H20
+        If ProtNummer = 1 Then
+            ProtText.Text = strtexte(103)
+            Baud = "9600"
+            HS = False 'Anzeigegerät an IPC-Com ohne Handshake. Abfrage, ob Commportposition und Handshake übereinstimmen
+            TelWert(0) = &HFE
+            TelWert(1) = 55
+            TelWert(2) = 7
+            TelWert(3) = 5
+            TelWert(4) = 0
+            TelWert(5) = &H30
+            TelWert(6) = &H20
             Form.ShowDialog()
             ' Attempt 1 also needs reply code &H85 (133) in byte 3. Bytes 4 to 13 are then shown
             ' as text, byte 15 as version, and bytes 17, 18 and 19 as day.month.(2000 + year).
-            If Init.DatenFehler = 0 And Init.TelWert(3) = Val("&H85") Then  'Daten richtig
-                strAdr = vbCrLf & Chr(Init.TelWert(4)) & Chr(Init.TelWert(5)) & Chr(Init.TelWert(6)) & Chr(Init.TelWert(7))
-                strAdr = strAdr & Chr(Init.TelWert(8)) & Chr(Init.TelWert(9)) & Chr(Init.TelWert(10)) & Chr(Init.TelWert(11))
-                strAdr = strAdr & Chr(Init.TelWert(12)) & Chr(Init.TelWert(13)) & "Version " & Init.TelWert(15)
-                strAdr = strAdr & " / " & Init.TelWert(17) & "." & Init.TelWert(18) & "." & (2000 + Init.TelWert(19))
-                MsgBox(Init.strtexte(102) & strAdr, MsgBoxStyle.Information, Init.strtexte(104))
+            If DatenFehler = 0 And TelWert(3) = Val("&H85") Then  'Daten richtig
+                strAdr = vbCrLf & Chr(TelWert(4)) & Chr(TelWert(5)) & Chr(TelWert(6)) & Chr(TelWert(7))
+                strAdr = strAdr & Chr(TelWert(8)) & Chr(TelWert(9)) & Chr(TelWert(10)) & Chr(TelWert(11))
+                strAdr = strAdr & Chr(TelWert(12)) & Chr(TelWert(13)) & "Version " & TelWert(15)
+                strAdr = strAdr & " / " & TelWert(17) & "." & TelWert(18) & "." & (2000 + TelWert(19))
+                MsgBox(strtexte(102) & strAdr, MsgBoxStyle.Information, strtexte(104))
                 InCfg()
             Else    'Pech gehabt!
-                Init.ProtNummer += 1
+                ProtNummer += 1
                 ' The next attempt starts from TimerProt_Tick, not by a direct call, so this call
                 ' returns and Form9 is closed before the next one opens.
                 TimerProt.Enabled = True
             End If
-        ElseIf Init.ProtNummer = 2 Then
-            ProtText.Text = Init.strtexte(73) & Init.ProtNummer
-            Init.Baud = "2400"
-            Init.HS = False 'Gerät, welches kein Binärmodell ist, langsam oder schnell ohne Handshake
-            Init.TelWert(0) = Init.SlaveAdress
-            Init.TelWert(1) = 55
-            Init.TelWert(2) = 7
-            Init.TelWert(3) = 5
-            Init.TelWert(4) = 0
-            Init.TelWert(5) = &H30
-            Init.TelWert(6) = &H4
+        ElseIf ProtNummer = 2 Then
+            ProtText.Text = strtexte(73) & ProtNummer
+            Baud = "2400"
+            HS = False 'Gerät, welches kein Binärmodell ist, langsam oder schnell ohne Handshake
+            TelWert(0) = SlaveAdress
+            TelWert(1) = 55
+            TelWert(2) = 7
+            TelWert(3) = 5
+            TelWert(4) = 0
+            TelWert(5) = &H30
+            TelWert(6) = &H4
             Form.ShowDialog()
-            If Init.DatenFehler = 0 Then
-                MsgBox(Init.strtexte(62), MsgBoxStyle.Information, Init.strtexte(104))
+            If DatenFehler = 0 Then
+                MsgBox(strtexte(62), MsgBoxStyle.Information, strtexte(104))
                 InCfg()
             Else    'Pech gehabt!
-                Init.ProtNummer += 1
+                ProtNummer += 1
                 TimerProt.Enabled = True
             End If
-        ElseIf Init.ProtNummer = 3 Then
-            ProtText.Text = Init.strtexte(73) & Init.ProtNummer
-            Init.Baud = "2400"
-            Init.HS = False 'Binärmodell von Anzeigegerät am IPC-Com ohne Handshake
-            Init.TelWert(0) = &H70
-            Init.TelWert(1) = 55
-            Init.TelWert(2) = 7
-            Init.TelWert(3) = 5
-            Init.TelWert(4) = 0
-            Init.TelWert(5) = &H30
-            Init.TelWert(6) = &H4
+        ElseIf ProtNummer = 3 Then
+            ProtText.Text = strtexte(73) & ProtNummer
+            Baud = "2400"
+            HS = False 'Binärmodell von Anzeigegerät am IPC-Com ohne Handshake
+            TelWert(0) = &H70
+            TelWert(1) = 55
+            TelWert(2) = 7
+            TelWert(3) = 5
+            TelWert(4) = 0
+            TelWert(5) = &H30
+            TelWert(6) = &H4
             Form.ShowDialog()
-            If Init.DatenFehler = 0 Then
-                MsgBox(Init.strtexte(62), MsgBoxStyle.Information, Init.strtexte(104))
+            If DatenFehler = 0 Then
+                MsgBox(strtexte(62), MsgBoxStyle.Information, strtexte(104))
                 InCfg()
             Else    'Pech gehabt!
-                Init.ProtNummer += 1
+                ProtNummer += 1
                 TimerProt.Enabled = True
             End If
-        ElseIf Init.ProtNummer = 4 Then
-            ProtText.Text = Init.strtexte(73) & Init.ProtNummer
-            Init.Baud = "9600"
-            Init.HS = False 'Gerät, welches kein Binärmodell ist, schnell ohne Handshake
-            Init.TelWert(0) = Init.SlaveAdress
-            Init.TelWert(1) = 55
-            Init.TelWert(2) = 7
-            Init.TelWert(3) = 5
-            Init.TelWert(4) = 0
-            Init.TelWert(5) = &H30
-            Init.TelWert(6) = &H4
+        ElseIf ProtNummer = 4 Then
+            ProtText.Text = strtexte(73) & ProtNummer
+            Baud = "9600"
+            HS = False 'Gerät, welches kein Binärmodell ist, schnell ohne Handshake
+            TelWert(0) = SlaveAdress
+            TelWert(1) = 55
+            TelWert(2) = 7
+            TelWert(3) = 5
+            TelWert(4) = 0
+            TelWert(5) = &H30
+            TelWert(6) = &H4
             Form.ShowDialog()
-            If Init.DatenFehler = 0 Then
-                MsgBox(Init.strtexte(62), MsgBoxStyle.Information, Init.strtexte(104))
+            If DatenFehler = 0 Then
+                MsgBox(strtexte(62), MsgBoxStyle.Information, strtexte(104))
                 InCfg()
             Else    'Pech gehabt!
-                Init.ProtNummer += 1
+                ProtNummer += 1
                 TimerProt.Enabled = True
             End If
-        ElseIf Init.ProtNummer = 5 Then
-            ProtText.Text = Init.strtexte(73) & Init.ProtNummer
-            Init.Baud = "9600"
-            Init.HS = True  'Gerät, welches kein Binärmodell ist, schnell mit Handshake
-            Init.TelWert(0) = Init.SlaveAdress
-            Init.TelWert(1) = 55
-            Init.TelWert(2) = 7
-            Init.TelWert(3) = 5
-            Init.TelWert(4) = 0
-            Init.TelWert(5) = &H30
-            Init.TelWert(6) = &H4
+        ElseIf ProtNummer = 5 Then
+            ProtText.Text = strtexte(73) & ProtNummer
+            Baud = "9600"
+            HS = True  'Gerät, welches kein Binärmodell ist, schnell mit Handshake
+            TelWert(0) = SlaveAdress
+            TelWert(1) = 55
+            TelWert(2) = 7
+            TelWert(3) = 5
+            TelWert(4) = 0
+            TelWert(5) = &H30
+            TelWert(6) = &H4
             Form.ShowDialog()
-            If Init.DatenFehler = 0 Then
-                MsgBox(Init.strtexte(62), MsgBoxStyle.Information, Init.strtexte(104))
+            If DatenFehler = 0 Then
+                MsgBox(strtexte(62), MsgBoxStyle.Information, strtexte(104))
                 InCfg()
             Else    'Pech gehabt!
                 ' Last attempt: the search stops here and TimerProt is not started again.
                 ProtText.Visible = False
-                MsgBox(Init.strtexte(71), MsgBoxStyle.Information, Init.strtexte(104))
+                MsgBox(strtexte(71), MsgBoxStyle.Information, strtexte(104))
             End If
         End If
     End Sub
@@ -215,7 +215,7 @@ Partial Public Class Form1
     Private Sub TimerProt_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerProt.Tick
         ' Disabled first so each tick starts exactly one attempt.
         TimerProt.Enabled = False
-        If Init.ProtNummer < 7 Then ProtokollSuchen()
+        If ProtNummer < 7 Then ProtokollSuchen()
     End Sub
     ''' <summary>
     ''' Rewrites ParaWin.cfg only for settings that differ from BaudAlt/HSAlt. If neither changed,
@@ -224,14 +224,14 @@ Partial Public Class Form1
     Private Sub InCfg()
         ProtText.Visible = False
         'In Datei ParaWin.cfg die neuen Einstellungen für Baudrate und Handshake ablegen
-        If Init.BaudAlt <> Init.Baud Then
+        If BaudAlt <> Baud Then
             ' Holds at most 51 lines, so the file must not be longer.
             Dim strDat(50) As String
             Dim FN As String    'Dateiname
             Dim i As Int16, f As Int16
             Dim z As String
 
-            FN = Init.KonPfad & "/" & "ParaWin.cfg"
+            FN = KonPfad & "/" & "ParaWin.cfg"
             Try 'Zunächst müssen die Daten übernommen werden
                 FileOpen(1, FN, OpenMode.Input)
             Catch
@@ -268,7 +268,7 @@ Partial Public Class Form1
             ' changed setting.
             i = i - 1 'Datum eintragen
             strDat(i) = Date.Now
-            strDat(f + 1) = Init.Baud  'Baudrate einschreiben
+            strDat(f + 1) = Baud  'Baudrate einschreiben
 
             f = 0
             'Daten speichern
@@ -288,13 +288,13 @@ Partial Public Class Form1
 
         End If
         'Handshake überprüfen
-        If Init.HSAlt <> Init.HS Then
+        If HSAlt <> HS Then
             Dim strDat(50) As String
             Dim FN As String    'Dateiname
             Dim i As Int16, f As Int16
             Dim z As String, t As String
 
-            FN = Init.KonPfad & "/" & "ParaWin.cfg"
+            FN = KonPfad & "/" & "ParaWin.cfg"
             Try 'Zunächst müssen die Daten übernommen werden
                 FileOpen(1, FN, OpenMode.Input)
             Catch
@@ -327,7 +327,7 @@ Partial Public Class Form1
             i = i - 1 'Datum eintragen
             strDat(i) = Date.Now
             ' Handshake is stored as "1" for on and "0" for off.
-            If Init.HS = False Then t = "0" Else t = "1"
+            If HS = False Then t = "0" Else t = "1"
             strDat(f + 2) = t  'Handshake einschreiben: Auf diese Stelle im Array ist es fest
 
             f = 0
@@ -352,29 +352,29 @@ Partial Public Class Form1
         CloseAnalog()
         ' The calibration form is chosen by the file types in Dateityp. Factory settings are
         ' offered only outside the *.ANI branch and only to Factory or Fertigung.
-        If Init.Dateityp.IndexOf("*.ANI") <> -1 Then
+        If Dateityp.IndexOf("*.ANI") <> -1 Then
             Dim Form As Abgleich
             Form = New Abgleich
             Form.ShowDialog()
         Else
-            If Init.Dateityp.IndexOf("*.1KE") <> -1 Or Init.Dateityp.IndexOf("*.2KE") <> -1 Then
+            If Dateityp.IndexOf("*.1KE") <> -1 Or Dateityp.IndexOf("*.2KE") <> -1 Then
                 Dim Form As Abgleich91
                 Form = New Abgleich91
                 Form.ShowDialog()
-            ElseIf Init.Dateityp.IndexOf("*.101") <> -1 Or Init.Dateityp.IndexOf("*.102") <> -1 Or Init.Dateityp.IndexOf("*.111") <> -1 Or Init.Dateityp.IndexOf("*.112") <> -1 Then
+            ElseIf Dateityp.IndexOf("*.101") <> -1 Or Dateityp.IndexOf("*.102") <> -1 Or Dateityp.IndexOf("*.111") <> -1 Or Dateityp.IndexOf("*.112") <> -1 Then
                 Dim Form As Abgleich101
                 Form = New Abgleich101
                 Form.ShowDialog()
             End If
             'Möglichkeit, Sollwerte zu setzen, nur ins Werk
-            If Init.IdentUser = Init.Factory Or Init.IdentUser = Init.Fertigung Then Eichung.WerksEinstellung()
+            If IdentUser = Factory Or IdentUser = Fertigung Then WerksEinstellung()
         End If
     End Sub
 
     Private Sub Menuitem37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem37.Click 'Start-Bildschirm
         Dim Form As Startbild
         Form = New Startbild
-        Init.bolFlag = True 'Die eigentlich als Subroutine konzipierte Startbild-Routine wird des Programmablaufs wegen auch
+        bolFlag = True 'Die eigentlich als Subroutine konzipierte Startbild-Routine wird des Programmablaufs wegen auch
         'beim Start als Form abgewickelt. Um einen unnötigen Build zu vermeiden, wird diese durch eine globale 'Variable geschützt.
         Form.ShowDialog()
     End Sub
@@ -405,7 +405,7 @@ Partial Public Class Form1
     Private Sub MenuItem33_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem33.Click
         ' First click shows the current address in hex for editing. The second click applies it.
         If TextBox1.Visible = False Then
-            TextBox1.Text = Hex(Init.SlaveAdress)
+            TextBox1.Text = Hex(SlaveAdress)
             TextBox1.Visible = True
         Else
             ' Empty text leaves the box open and the address unchanged.
@@ -416,9 +416,9 @@ Partial Public Class Form1
                 Ad = Val("&H" & TextBox1.Text)
                 ' Only 1 to 255 is taken. 0 or larger values close the box and keep the old
                 ' address.
-                If Ad > 0 And Ad < 256 Then Init.SlaveAdress = CType(Ad, Byte)
+                If Ad > 0 And Ad < 256 Then SlaveAdress = CType(Ad, Byte)
                 TextBox1.Visible = False
-                MenuItem33.Text = "Slave Adress " & Hex(Init.SlaveAdress)
+                MenuItem33.Text = "Slave Adress " & Hex(SlaveAdress)
             End If
         End If
     End Sub
@@ -427,32 +427,32 @@ Partial Public Class Form1
     ''' &amp;HAE.
     ''' </summary>
     Public Sub Menu33()
-        If Init.IdentUser = Init.Customer Or Init.IdentUser = Init.Factory Then 'Slave Adress nur veränderbar für Firma und Sellaro, Wert aktualsieren, wenn eingeknickt
+        If IdentUser = Customer Or IdentUser = Factory Then 'Slave Adress nur veränderbar für Firma und Sellaro, Wert aktualsieren, wenn eingeknickt
             MenuItem33.Enabled = True
             MenuItem33.Visible = True
         Else
             MenuItem33.Enabled = False
             MenuItem33.Visible = False
-            Init.SlaveAdress = &HAE
+            SlaveAdress = &HAE
         End If
     End Sub
 
     Private Sub MenuItem34_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem34.Click
         ' Opens only for Fertigung with ParamAusGerät set and program type 001, 002, 003, 005 or
         ' 009.
-        If Not ((Init.IdentUser <> Init.Fertigung Or Not Init.ParamAusGerät) OrElse _
-            (Init.strProgrammtype <> "001" And Init.strProgrammtype <> "002" _
-            And Init.strProgrammtype <> "003" And Init.strProgrammtype <> "005" _
-            And Init.strProgrammtype <> "009")) Then
+        If Not ((IdentUser <> Fertigung Or Not ParamAusGerät) OrElse _
+            (strProgrammtype <> "001" And strProgrammtype <> "002" _
+            And strProgrammtype <> "003" And strProgrammtype <> "005" _
+            And strProgrammtype <> "009")) Then
             Dim Form As Programmnummer
             Form = New Programmnummer
             Form.ShowDialog()
             ' bolFlag set by the dialog leads to CloseParam.
-            If Init.bolFlag Then CloseParam() 'Verlassen der Programmnummer bedeutet Wechsel vom Display ins Gerät Parametersatz in Gerät kopieren
+            If bolFlag Then CloseParam() 'Verlassen der Programmnummer bedeutet Wechsel vom Display ins Gerät Parametersatz in Gerät kopieren
         End If
     End Sub
     Public Sub Menu34()  'Kopieren der Geräteparameter ins Display
-        If Init.IdentUser = Init.Fertigung And Init.ParamAusGerät Then
+        If IdentUser = Fertigung And ParamAusGerät Then
             MenuItem34.Enabled = True
             MenuItem34.Visible = True
         Else
@@ -471,10 +471,10 @@ Partial Public Class Form1
 
         ' Sorts Gruppe 0 to grpmax in place, so list positions equal Gruppe indexes, which
         ' SelectedIndexChanged relies on.
-        Array.Sort(Init.Gruppe, 0, Init.grpmax + 1)
+        Array.Sort(Gruppe, 0, grpmax + 1)
         ' Runs at least once, so Gruppe(0) must exist even when grpmax is 0.
         Do
-            StrTeil = Init.Gruppe(i)
+            StrTeil = Gruppe(i)
             ' Removes every "+" and cuts the text at the first ";", e.g. "+Ausgang;12" shows as
             ' "Ausgang". A ";" at position 0 is kept.
             Do
@@ -486,8 +486,8 @@ Partial Public Class Form1
             If Ind > 0 Then StrTeil = StrTeil.Remove(Ind, Ln - Ind)
             ParaWahl.Items.Add(StrTeil)
             i = i + 1
-        Loop Until i > Init.grpmax
-        Init.Aktgrp = 0 'erste Parametergruppe
+        Loop Until i > grpmax
+        Aktgrp = 0 'erste Parametergruppe
     End Sub
 
     Private Sub ParaWahl_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParaWahl.SelectedIndexChanged
@@ -497,11 +497,11 @@ Partial Public Class Form1
         ' The number after ";" becomes the current group, e.g. "Ausgang;12" gives Aktgrp 12.
         ' Without ";", Aktgrp keeps its previous value, as it does while no line is selected.
         If ParaWahl.SelectedIndex < 0 Then Exit Sub
-        StrTeil = Init.Gruppe(ParaWahl.SelectedIndex)
+        StrTeil = Gruppe(ParaWahl.SelectedIndex)
         Ind = StrTeil.IndexOf(";")
         If Ind > 0 Then
             StrTeil = StrTeil.Remove(0, Ind + 1)
-            Init.Aktgrp = CType(StrTeil, Integer)
+            Aktgrp = CType(StrTeil, Integer)
         End If
     End Sub
 
@@ -524,20 +524,20 @@ Partial Public Class Form1
                 StBt = vbNullString
         End Select
         If StBt = "L" Then 'wenn die linke Maustaste gedrückt wurde...
-            ' A second left press while Init.Klick is still set counts as a double click. The
+            ' A second left press while Klick is still set counts as a double click. The
             ' first press only starts ClickTimer.
-            If Not Init.Klick Then
+            If Not Klick Then
                 ClickTimer.Enabled = True
-                Init.Klick = True
+                Klick = True
             Else
                 ParaWahl.Visible = False
                 ParameterAnzeigen()
-                ParameterFenster.TopIndex = Init.Aktgrp
-                ParameterFenster.SelectedIndex = Init.Aktgrp 'Aktuelle Gruppe anzeigen
+                ParameterFenster.TopIndex = Aktgrp
+                ParameterFenster.SelectedIndex = Aktgrp 'Aktuelle Gruppe anzeigen
             End If
         Else
             ClickTimer.Enabled = False
-            Init.Klick = False
+            Klick = False
         End If
     End Sub
 
@@ -561,15 +561,15 @@ Partial Public Class Form1
         End Select
         If StBt = "L" Then 'wenn die linke Maustaste gedrückt wurde...
             ' Same double-click rule as ParaWahl. The second press takes the value by WertNehmen.
-            If Not Init.Klick Then
+            If Not Klick Then
                 ClickTimer.Enabled = True
-                Init.Klick = True
+                Klick = True
             Else
                 WertNehmen()
             End If
         Else
             ClickTimer.Enabled = False
-            Init.Klick = False
+            Klick = False
         End If
     End Sub
 

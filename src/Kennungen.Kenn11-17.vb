@@ -12,74 +12,74 @@ Partial Module Kennungen
 
         ' The title is the parameter text after the first dash. Without a dash IndexOf gives -1,
         ' so Remove(0, 0) keeps the whole text. A dash at position 0 leaves TitelText as it was.
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         ' All eleven list slots are cleared so entries left by a parameter with more choices do
         ' not show. Only slots 0 and 1 are refilled.
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         ' Slot 0 holds strtexte(21), which is answer "0" and means bit set. Slot 1 holds
         ' strtexte(22), which is answer "1" and means bit clear.
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
         ' A parameter whose ParaMin is "H1" may only be changed when IdentUser equals Fertigung.
         ' Any other user gets strtexte(105) and leaves before the dialog, so nothing is shown or
         ' written.
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
         ' This preselects the current state. RetListe becomes 0 if the bit is set and 1 if it is
         ' clear, matching the list order.
-        WertAnzeigen11(Init.ParaAdr(Init.NmrSollwert))
+        WertAnzeigen11(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
         ' Nothing is written unless bolFlag is True after the dialog closes.
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
+            strTemp = ParaAdr(NmrSollwert)
             ' The hex address becomes an index into bytSollwert, relative to the page base AdrH *
             ' 256. For example, ParaAdr "1A3" with AdrH "1" gives 0x1A3 - 0x100 = 419 - 256 = 163.
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             ' RetListe is compared as a string, and any value other than "0" or "1" writes
             ' nothing.
             Select Case AntwortZ
                 Case "0"
                     ' This is a read-modify-write on the stored byte, so the other seven bits
                     ' survive. For example, 88 (0x58) Or 2 = 90 (0x5A).
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 2
+                    sinNeuesSoll = bytSollwert(EADR) Or 2
                     ' The new byte is placed in DWert1 before DatenSenden runs, and DatenSenden is
                     ' given only the address string.
-                    Init.DWert1 = Init.sinNeuesSoll
+                    DWert1 = sinNeuesSoll
                     ' When ParamAusDatei is False the byte is sent and bytSollwert is not updated
                     ' here. When it is True the byte is stored in bytSollwert and nothing is sent.
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         ' BitAnhängigkeit gets the answer (0 = set, 1 = clear) and the same mask
                         ' used above, in both branches.
                         BitAnhängigkeit(0, strTemp, 2)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 2)
                     End If
                 Case "1"
                     ' 253 is 255 minus 2, so only bit 1 is cleared. For example, 90 And 253 = 88.
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 253
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 253
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 253)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 253)
                     End If
             End Select
@@ -98,19 +98,19 @@ Partial Module Kennungen
             Wert = Val("&H" & A)
             ' This uses the same page offset as Werteingeben11: the address minus AdrH * 256
             ' indexes bytSollwert.
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         ' RetListe uses the same coding as the answer, 0 for bit set and 1 for bit clear.
         If (Wert And 2) = 2 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -121,51 +121,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen12(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen12(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 4
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 4
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 4)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 4)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 251
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 251
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 251)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 251)
                     End If
             End Select
@@ -180,18 +180,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 4) = 4 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -202,51 +202,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen13(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen13(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 8
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 8
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 8)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 8)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 247
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 247
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 247)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 247)
                     End If
             End Select
@@ -261,18 +261,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 8) = 8 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -283,51 +283,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen14(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen14(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 16
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 16
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 16)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 16)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 239
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 239
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 239)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 239)
                     End If
             End Select
@@ -342,18 +342,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 16) = 16 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -364,51 +364,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen15(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen15(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 32
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 32
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 32)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 32)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 223
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 223
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 223)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 223)
                     End If
             End Select
@@ -423,18 +423,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 32) = 32 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -445,51 +445,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen16(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen16(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 64
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 64
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 64)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 64)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 191
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 191
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 191)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 191)
                     End If
             End Select
@@ -504,18 +504,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 64) = 64 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub
@@ -527,51 +527,51 @@ Partial Module Kennungen
         'Bit-Schalter
         Dim z, p As Integer
 
-        p = Init.strParameterText(Init.NmrSollwert).IndexOf("-")
+        p = strParameterText(NmrSollwert).IndexOf("-")
         If p <> 0 Then
-            Init.TitelText = Init.strParameterText(Init.NmrSollwert).Remove(0, p + 1)
+            TitelText = strParameterText(NmrSollwert).Remove(0, p + 1)
         End If
         For z = 0 To 10
-            Init.Liste(z) = ""
+            Liste(z) = ""
         Next z
         For z = 0 To 1
-            Init.Liste(z) = Init.strtexte(21 + z)
+            Liste(z) = strtexte(21 + z)
         Next z
-        If Init.ParaMin(Init.NmrSollwert) = "H1" Then
-            If Init.IdentUser <> Init.Fertigung Then
-                MsgBox(Init.strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
+        If ParaMin(NmrSollwert) = "H1" Then
+            If IdentUser <> Fertigung Then
+                MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
         End If
-        Init.SWText = Init.strtexte(18) & " " & Init.strtexte(21) & " / " & Init.strtexte(22)
-        WertAnzeigen17(Init.ParaAdr(Init.NmrSollwert))
+        SWText = strtexte(18) & " " & strtexte(21) & " / " & strtexte(22)
+        WertAnzeigen17(ParaAdr(NmrSollwert))
         Dim sollfenster As JaNein = New JaNein()
         Dim AntwortZ As String
         sollfenster.ShowDialog()
-        If Init.bolFlag = True Then
+        If bolFlag = True Then
             Dim strTemp As String
-            strTemp = Init.ParaAdr(Init.NmrSollwert)
-            Init.EADR = CInt(CInt("&H" & strTemp) - Val("&H" & Init.AdrH) * 256)
-            AntwortZ = Init.RetListe
+            strTemp = ParaAdr(NmrSollwert)
+            EADR = CInt(CInt("&H" & strTemp) - Val("&H" & AdrH) * 256)
+            AntwortZ = RetListe
             Select Case AntwortZ
                 Case "0"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) Or 128
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) Or 128
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(0, strTemp, 128)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(0, strTemp, 128)
                     End If
                 Case "1"
-                    Init.sinNeuesSoll = Init.bytSollwert(Init.EADR) And 127
-                    Init.DWert1 = Init.sinNeuesSoll
-                    If Not Init.ParamAusDatei Then
-                        Texte_dv.DatenSenden(1, strTemp)
+                    sinNeuesSoll = bytSollwert(EADR) And 127
+                    DWert1 = sinNeuesSoll
+                    If Not ParamAusDatei Then
+                        DatenSenden(1, strTemp)
                         BitAnhängigkeit(1, strTemp, 127)
                     Else
-                        Init.bytSollwert(Init.EADR) = Init.sinNeuesSoll
+                        bytSollwert(EADR) = sinNeuesSoll
                         BitAnhängigkeit(1, strTemp, 127)
                     End If
             End Select
@@ -586,18 +586,18 @@ Partial Module Kennungen
 
         If B = "" Then
             Wert = Val("&H" & A)
-            Longint = Val("&H" & Init.AdrH) * 256
+            Longint = Val("&H" & AdrH) * 256
             Longint = Wert - Longint
-            Wert = Init.bytSollwert(Longint)
+            Wert = bytSollwert(Longint)
         Else
             Wert = Val("&H" & B)
         End If
         If (Wert And 128) = 128 Then
-            Init.strSollIst = Init.strtexte(21)
-            Init.RetListe = 0
+            strSollIst = strtexte(21)
+            RetListe = 0
         Else
-            Init.strSollIst = Init.strtexte(22)
-            Init.RetListe = 1
+            strSollIst = strtexte(22)
+            RetListe = 1
         End If
         Länge()
     End Sub

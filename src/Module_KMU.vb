@@ -216,7 +216,7 @@ Module Module_KMU
         Dim DWert As Integer
         Dim Frm As JaNein
 
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         ' The title is the text after the first dash, so "12-Overspeed" gives "Overspeed". Without
         ' a dash, IndexOf returns -1 and Remove(0, 0) keeps the whole text. A dash at position 0
         ' leaves TitelText as it was.
@@ -312,7 +312,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -373,7 +373,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form3
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -426,7 +426,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -479,7 +479,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form3
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -535,7 +535,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -592,7 +592,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -649,7 +649,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -704,7 +704,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -760,7 +760,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Komma2
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -815,7 +815,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form3
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -872,7 +872,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Komma2
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
@@ -926,7 +926,7 @@ Module Module_KMU
         Dim Diff As Integer
         Dim DialogText As String
         Dim Frm As Form5
-        DialogText = strParameterText(Init.NmrSollwert)
+        DialogText = strParameterText(NmrSollwert)
         Diff = DialogText.IndexOf("-")
         If Diff <> 0 Then
             DialogText = DialogText.Remove(0, Diff + 1)
