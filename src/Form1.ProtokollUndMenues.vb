@@ -367,7 +367,7 @@ Partial Public Class Form1
                 Form.ShowDialog()
             End If
             'Möglichkeit, Sollwerte zu setzen, nur ins Werk
-            If IdentUser = Factory Or IdentUser = Fertigung Then WerksEinstellung()
+            If Init.IdentUser = Init.Factory Or Init.IdentUser = Init.Fertigung Then Eichung.WerksEinstellung()
         End If
     End Sub
 
@@ -427,7 +427,7 @@ Partial Public Class Form1
     ''' &amp;HAE.
     ''' </summary>
     Public Sub Menu33()
-        If IdentUser = Customer Or IdentUser = Factory Then 'Slave Adress nur veränderbar für Firma und Sellaro, Wert aktualsieren, wenn eingeknickt
+        If Init.IdentUser = Init.Customer Or Init.IdentUser = Init.Factory Then 'Slave Adress nur veränderbar für Firma und Sellaro, Wert aktualsieren, wenn eingeknickt
             MenuItem33.Enabled = True
             MenuItem33.Visible = True
         Else
@@ -440,7 +440,7 @@ Partial Public Class Form1
     Private Sub MenuItem34_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem34.Click
         ' Opens only for Fertigung with ParamAusGerät set and program type 001, 002, 003, 005 or
         ' 009.
-        If Not ((IdentUser <> Fertigung Or Not ParamAusGerät) OrElse _
+        If Not ((Init.IdentUser <> Init.Fertigung Or Not Init.ParamAusGerät) OrElse _
             (strProgrammtype <> "001" And strProgrammtype <> "002" _
             And strProgrammtype <> "003" And strProgrammtype <> "005" _
             And strProgrammtype <> "009")) Then
@@ -452,7 +452,7 @@ Partial Public Class Form1
         End If
     End Sub
     Public Sub Menu34()  'Kopieren der Geräteparameter ins Display
-        If IdentUser = Fertigung And ParamAusGerät Then
+        If Init.IdentUser = Init.Fertigung And Init.ParamAusGerät Then
             MenuItem34.Enabled = True
             MenuItem34.Visible = True
         Else

@@ -30,7 +30,7 @@ Partial Module Kennungen
         ' Any other user gets strtexte(105) and leaves before the dialog, so nothing is shown or
         ' written.
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -132,7 +132,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -213,7 +213,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -294,7 +294,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -375,7 +375,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -456,7 +456,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
@@ -538,7 +538,7 @@ Partial Module Kennungen
             Liste(z) = strtexte(21 + z)
         Next z
         If ParaMin(NmrSollwert) = "H1" Then
-            If IdentUser <> Fertigung Then
+            If Init.IdentUser <> Init.Fertigung Then
                 MsgBox(strtexte(105), MsgBoxStyle.Exclamation, "ParaWin")
                 Exit Sub
             End If
