@@ -478,7 +478,7 @@ Partial Public Class Form1
         MenuItem10.Enabled = False 'Genauso Istwerte holen
         MenuItem27.Visible = False
         MenuItem29.Visible = False
-        MenuItem32.Visible = False
+        MenuItem32.Enabled = False
         MenuItem30.Visible = False
 
         ' nicht parafile --- > Alles runter

@@ -99,6 +99,9 @@ Public Class GeraetTests
         Dim Vorher As String = Nothing, Nachher As String = Nothing
         MitGeraet(Sub(F, Einheit)
                       Holen(F)
+                      F.MenuItem6.PerformClick()
+                      Holen(F)
+                      Assert.True(F.MenuItem32.Visible AndAlso F.MenuItem32.Enabled)
                       Einheit.Setzen(&H50, New Byte() {0, 0, 12, 1, 1, 20})
                       F.MenuItem32.PerformClick()
                       Assert.Equal(Date.Now.Year - 2000, CInt(Einheit.Holen(&H50, 6)(5)))
